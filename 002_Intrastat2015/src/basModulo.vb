@@ -204,8 +204,8 @@ Errore:
             pProcess.Start()
 
         Catch ex As Exception
-            pProcess.StartInfo.FileName = "rundll32.exe"
-            pProcess.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
+            pProcess.StartInfo.FileName = If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "rundll32.exe")
+            pProcess.StartInfo.Arguments = If(Environment.OSVersion.Platform = PlatformID.Unix, "", "shell32.dll,OpenAs_RunDLL ") & ILink
             pProcess.Start()
 
         End Try

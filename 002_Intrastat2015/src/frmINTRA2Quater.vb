@@ -82,7 +82,7 @@ Public Class frmINTRA2Quater
         Dato(6) = txtDato6.Text
         ' The text format matches the dtpDato7 CustomFormat, for example 5 March 2015 becomes
         ' "05/03/15".
-        Dato(7) = Format(dtpDato7.Value, "dd/MM/yy")
+        Dato(7) = Strings.Format(dtpDato7.Value, "dd/MM/yy")
         Dato(8) = txtDato8.Text
         Dato(9) = cmbDato9.Text
         Dato(10) = cmbDato10.Text

@@ -6,13 +6,13 @@ Partial Public Class frmModello
     Dim ControllaUscita As Boolean = True
     Dim InviaFile As Boolean = False
 
-    Dim daBis As New System.Data.OleDb.OleDbDataAdapter
+    Dim daBis As New ADODB.OleDbDataAdapter
     Dim dsBis As New System.Data.DataSet
-    Dim daTer As New System.Data.OleDb.OleDbDataAdapter
+    Dim daTer As New ADODB.OleDbDataAdapter
     Dim dsTer As New System.Data.DataSet
-    Dim daQuater As New System.Data.OleDb.OleDbDataAdapter
+    Dim daQuater As New ADODB.OleDbDataAdapter
     Dim dsQuater As New System.Data.DataSet
-    Dim daQuiquies As New System.Data.OleDb.OleDbDataAdapter
+    Dim daQuiquies As New ADODB.OleDbDataAdapter
     Dim dsQuiquies As New System.Data.DataSet
 
     Public Sub New()

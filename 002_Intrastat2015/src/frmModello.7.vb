@@ -53,11 +53,11 @@ Partial Public Class frmModello
         If optPeriodo1.Checked = True Then
             strPeriodicita = "M"
             NPeriodo = udMese.Text
-            Anno = Right(lblAnno1.Text, 2)
+            Anno = Strings.Right(lblAnno1.Text, 2)
         Else
             strPeriodicita = "T"
             NPeriodo = "0" & udTrimestre.Text
-            Anno = Right(lblAnno2.Text, 2)
+            Anno = Strings.Right(lblAnno2.Text, 2)
 
             ' CONTENUTOELENCHI becomes "8" or "9" only for a quarterly period with one of these
             ' options checked. In every other case it stays "0".

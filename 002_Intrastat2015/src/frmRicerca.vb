@@ -40,7 +40,7 @@ Public Class frmRicerca
 
             Case "NOMENCLATURA_COMBINATA"
 
-                Dim cnLettura As New System.Data.OleDb.OleDbDataAdapter
+                Dim cnLettura As New ADODB.OleDbDataAdapter
                 Dim rdDDTInternazionalein As New DataSet
 
                 Me.Text = "Tabella Nomenclature combinate"

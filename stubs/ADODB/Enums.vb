@@ -1,0 +1,18 @@
+' Stand-in for the ADODB enumerations (Microsoft ActiveX Data Objects) that the program names.
+' The values are those the code also passes as plain numbers (cursor 0/1, lock 1/3, location 2).
+Public Enum CursorTypeEnum
+    adOpenForwardOnly = 0
+    adOpenKeyset = 1
+    adOpenDynamic = 2
+    adOpenStatic = 3
+End Enum
+
+Public Enum LockTypeEnum
+    adLockReadOnly = 1
+    adLockPessimistic = 2
+    adLockOptimistic = 3
+End Enum
+
+Public Enum CursorLocationEnum
+    adUseServer = 2
+End Enum
