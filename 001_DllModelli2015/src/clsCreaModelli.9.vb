@@ -38,8 +38,8 @@ Partial Public Class clsCreaModelli
     End Sub
 
     ''' <summary>
-    ''' Saves one filled page as <IDs>_<n>.pdf in StrTmp (the system temp folder when TEMP is unset),
-    ''' lists it in FrmL and gathers it into PDFPrincipale.
+    ''' Saves one filled page as IDs_n.pdf (n counts the pages) in StrTmp, the system temp folder
+    ''' when TEMP is unset, lists it in FrmL and gathers it into PDFPrincipale.
     ''' </summary>
     Private Sub SalvaFile(ByVal Documento As PDFCreatorPilotLib.PDFDocument4)
         Dim NomeFile As String = System.IO.Path.Combine(If(StrTmp, System.IO.Path.GetTempPath()), IDs & "_" & (FrmL.lstvLista.Items.Count + 1) & ".pdf")
@@ -50,7 +50,7 @@ Partial Public Class clsCreaModelli
     End Sub
 
     ''' <summary>
-    ''' Puts the gathered pages into one PDF (NomeFile, or <IDs>.pdf beside the pages when it is "")
+    ''' Puts the gathered pages into one PDF (NomeFile, or IDs.pdf beside the pages when it is "")
     ''' and hands it to the system's opener, not waited for, from which the user prints it. The file
     ''' is the last item of FrmL's list. With no page it says so.
     ''' </summary>

@@ -556,7 +556,7 @@ errGestione:
 
                     ' A busy service gets its own message, while other service errors are shown as
                     ' returned.
-                    If VatService.RestituisciErrorePIVA = "{ 'SERVER_BUSY' }" Then
+                    If VatService.RestituisciErrorePIVA = "Server occupato, riprovare più tardi" Then
                         MsgBox("Servizio momentaneamente non disponibile", MsgBoxStyle.Critical, "Controllo Partita IVA Europeo")
                     Else
                         MsgBox(VatService.RestituisciErrorePIVA, MsgBoxStyle.Critical, "Controllo Partita IVA Europeo")

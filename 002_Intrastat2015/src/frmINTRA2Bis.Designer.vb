@@ -1,0 +1,569 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmINTRA2Bis
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.txtDato2 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp2 = New System.Windows.Forms.Button()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.txtDato3 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp3 = New System.Windows.Forms.Button()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.txtDenominazione = New System.Windows.Forms.TextBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.txtDato4 = New Janus.Windows.GridEX.EditControls.NumericEditBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.txtDato5 = New Janus.Windows.GridEX.EditControls.NumericEditBox()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.txtDato6 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp6 = New System.Windows.Forms.Button()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.txtDato7 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp7 = New System.Windows.Forms.Button()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.txtDato8 = New Janus.Windows.GridEX.EditControls.NumericEditBox()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.txtDato9 = New Janus.Windows.GridEX.EditControls.NumericEditBox()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.txtDato10 = New Janus.Windows.GridEX.EditControls.NumericEditBox()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.txtDato11 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp11 = New System.Windows.Forms.Button()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.txtDato12 = New Janus.Windows.GridEX.EditControls.NumericEditBox()
+        Me.cmdHelp12 = New System.Windows.Forms.Button()
+        Me.Label13 = New System.Windows.Forms.Label()
+        Me.txtDato13 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp13 = New System.Windows.Forms.Button()
+        Me.Label14 = New System.Windows.Forms.Label()
+        Me.txtDato14 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp14 = New System.Windows.Forms.Button()
+        Me.Label15 = New System.Windows.Forms.Label()
+        Me.txtDato15 = New System.Windows.Forms.TextBox()
+        Me.cmdHelp15 = New System.Windows.Forms.Button()
+        Me.cmdOK = New Janus.Windows.EditControls.UIButton()
+        Me.cmdCancel = New Janus.Windows.EditControls.UIButton()
+        Me.cmdControlloVAT = New Janus.Windows.EditControls.UIButton()
+        Me.UiGroupBox1 = New Janus.Windows.EditControls.UIGroupBox()
+        Me.cmbTipoCompilazione = New System.Windows.Forms.ComboBox()
+        CType(Me.UiGroupBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.UiGroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'UiGroupBox1
+        '
+        Me.UiGroupBox1.Controls.Add(Me.cmbTipoCompilazione)
+        Me.UiGroupBox1.Location = New System.Drawing.Point(15, 6)
+        Me.UiGroupBox1.Name = "UiGroupBox1"
+        Me.UiGroupBox1.Size = New System.Drawing.Size(450, 41)
+        Me.UiGroupBox1.TabIndex = 0
+        Me.UiGroupBox1.Text = "Tipo compilazione modello"
+        Me.UiGroupBox1.VisualStyle = Janus.Windows.UI.Dock.PanelVisualStyle.Office2003
+        '
+        'cmbTipoCompilazione
+        '
+        Me.cmbTipoCompilazione.FormattingEnabled = True
+        Me.cmbTipoCompilazione.Location = New System.Drawing.Point(6, 13)
+        Me.cmbTipoCompilazione.Name = "cmbTipoCompilazione"
+        Me.cmbTipoCompilazione.Size = New System.Drawing.Size(438, 21)
+        Me.cmbTipoCompilazione.TabIndex = 0
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(12, 59)
+        Me.Label2.Name = "Label2"
+        Me.Label2.TabIndex = 1
+        Me.Label2.Text = "Fornitore - Stato"
+        '
+        'txtDato2
+        '
+        Me.txtDato2.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato2.Location = New System.Drawing.Point(190, 56)
+        Me.txtDato2.MaxLength = 2
+        Me.txtDato2.Name = "txtDato2"
+        Me.txtDato2.Size = New System.Drawing.Size(33, 20)
+        Me.txtDato2.TabIndex = 2
+        Me.txtDato2.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp2
+        '
+        Me.cmdHelp2.Location = New System.Drawing.Point(229, 56)
+        Me.cmdHelp2.Name = "cmdHelp2"
+        Me.cmdHelp2.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp2.TabIndex = 3
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(12, 85)
+        Me.Label3.Name = "Label3"
+        Me.Label3.TabIndex = 4
+        Me.Label3.Text = "Fornitore - Codice IVA"
+        '
+        'txtDato3
+        '
+        Me.txtDato3.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato3.Location = New System.Drawing.Point(190, 82)
+        Me.txtDato3.MaxLength = 12
+        Me.txtDato3.Name = "txtDato3"
+        Me.txtDato3.Size = New System.Drawing.Size(92, 20)
+        Me.txtDato3.TabIndex = 5
+        Me.txtDato3.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp3
+        '
+        Me.cmdHelp3.Location = New System.Drawing.Point(288, 82)
+        Me.cmdHelp3.Name = "cmdHelp3"
+        Me.cmdHelp3.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp3.TabIndex = 6
+        '
+        'cmdControlloVAT
+        '
+        Me.cmdControlloVAT.Location = New System.Drawing.Point(330, 82)
+        Me.cmdControlloVAT.Name = "cmdControlloVAT"
+        Me.cmdControlloVAT.Size = New System.Drawing.Size(135, 20)
+        Me.cmdControlloVAT.TabIndex = 7
+        Me.cmdControlloVAT.Text = "&Controllo Codice IVA"
+        Me.cmdControlloVAT.VisualStyle = Janus.Windows.UI.VisualStyle.Office2007
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(12, 111)
+        Me.Label1.Name = "Label1"
+        Me.Label1.TabIndex = 8
+        Me.Label1.Text = "Denominazione (opzionale)"
+        '
+        'txtDenominazione
+        '
+        Me.txtDenominazione.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDenominazione.Location = New System.Drawing.Point(190, 108)
+        Me.txtDenominazione.MaxLength = 50
+        Me.txtDenominazione.Name = "txtDenominazione"
+        Me.txtDenominazione.Size = New System.Drawing.Size(275, 20)
+        Me.txtDenominazione.TabIndex = 9
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Location = New System.Drawing.Point(12, 137)
+        Me.Label4.Name = "Label4"
+        Me.Label4.TabIndex = 10
+        Me.Label4.Text = "Ammontare delle operazioni in euro"
+        '
+        'txtDato4
+        '
+        Me.txtDato4.DecimalDigits = 0
+        Me.txtDato4.Location = New System.Drawing.Point(190, 134)
+        Me.txtDato4.MaxLength = 13
+        Me.txtDato4.Name = "txtDato4"
+        Me.txtDato4.Size = New System.Drawing.Size(98, 20)
+        Me.txtDato4.TabIndex = 11
+        Me.txtDato4.Text = "0"
+        Me.txtDato4.Value = 0
+        Me.txtDato4.ValueType = Janus.Windows.GridEX.NumericEditValueType.Double
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(12, 163)
+        Me.Label5.Name = "Label5"
+        Me.Label5.TabIndex = 12
+        Me.Label5.Text = "Ammontare delle operazioni in valuta"
+        '
+        'txtDato5
+        '
+        Me.txtDato5.DecimalDigits = 0
+        Me.txtDato5.Enabled = False
+        Me.txtDato5.Location = New System.Drawing.Point(190, 160)
+        Me.txtDato5.MaxLength = 13
+        Me.txtDato5.Name = "txtDato5"
+        Me.txtDato5.Size = New System.Drawing.Size(98, 20)
+        Me.txtDato5.TabIndex = 13
+        Me.txtDato5.Text = "0"
+        Me.txtDato5.Value = 0
+        Me.txtDato5.ValueType = Janus.Windows.GridEX.NumericEditValueType.Double
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Location = New System.Drawing.Point(12, 189)
+        Me.Label6.Name = "Label6"
+        Me.Label6.TabIndex = 14
+        Me.Label6.Text = "Natura della transazione"
+        '
+        'txtDato6
+        '
+        Me.txtDato6.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato6.Location = New System.Drawing.Point(190, 186)
+        Me.txtDato6.MaxLength = 1
+        Me.txtDato6.Name = "txtDato6"
+        Me.txtDato6.Size = New System.Drawing.Size(40, 20)
+        Me.txtDato6.TabIndex = 15
+        Me.txtDato6.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp6
+        '
+        Me.cmdHelp6.Location = New System.Drawing.Point(236, 186)
+        Me.cmdHelp6.Name = "cmdHelp6"
+        Me.cmdHelp6.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp6.TabIndex = 16
+        '
+        'Label7
+        '
+        Me.Label7.AutoSize = True
+        Me.Label7.Location = New System.Drawing.Point(12, 215)
+        Me.Label7.Name = "Label7"
+        Me.Label7.TabIndex = 17
+        Me.Label7.Text = "Nomenclatura combinata"
+        '
+        'txtDato7
+        '
+        Me.txtDato7.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato7.Location = New System.Drawing.Point(190, 212)
+        Me.txtDato7.MaxLength = 8
+        Me.txtDato7.Name = "txtDato7"
+        Me.txtDato7.Size = New System.Drawing.Size(70, 20)
+        Me.txtDato7.TabIndex = 18
+        Me.txtDato7.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp7
+        '
+        Me.cmdHelp7.Location = New System.Drawing.Point(266, 212)
+        Me.cmdHelp7.Name = "cmdHelp7"
+        Me.cmdHelp7.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp7.TabIndex = 19
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Location = New System.Drawing.Point(12, 241)
+        Me.Label8.Name = "Label8"
+        Me.Label8.TabIndex = 20
+        Me.Label8.Text = "Massa netta"
+        '
+        'txtDato8
+        '
+        Me.txtDato8.DecimalDigits = 0
+        Me.txtDato8.Location = New System.Drawing.Point(190, 238)
+        Me.txtDato8.MaxLength = 10
+        Me.txtDato8.Name = "txtDato8"
+        Me.txtDato8.Size = New System.Drawing.Size(81, 20)
+        Me.txtDato8.TabIndex = 21
+        Me.txtDato8.Text = "0"
+        Me.txtDato8.Value = 0
+        Me.txtDato8.ValueType = Janus.Windows.GridEX.NumericEditValueType.Double
+        '
+        'Label9
+        '
+        Me.Label9.AutoSize = True
+        Me.Label9.Location = New System.Drawing.Point(12, 267)
+        Me.Label9.Name = "Label9"
+        Me.Label9.TabIndex = 22
+        Me.Label9.Text = "Unità supplementare"
+        '
+        'txtDato9
+        '
+        Me.txtDato9.DecimalDigits = 0
+        Me.txtDato9.Location = New System.Drawing.Point(190, 264)
+        Me.txtDato9.MaxLength = 10
+        Me.txtDato9.Name = "txtDato9"
+        Me.txtDato9.Size = New System.Drawing.Size(81, 20)
+        Me.txtDato9.TabIndex = 23
+        Me.txtDato9.Text = "0"
+        Me.txtDato9.Value = 0
+        Me.txtDato9.ValueType = Janus.Windows.GridEX.NumericEditValueType.Double
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Location = New System.Drawing.Point(12, 293)
+        Me.Label10.Name = "Label10"
+        Me.Label10.TabIndex = 24
+        Me.Label10.Text = "Valore statistico in euro"
+        '
+        'txtDato10
+        '
+        Me.txtDato10.DecimalDigits = 0
+        Me.txtDato10.Location = New System.Drawing.Point(190, 290)
+        Me.txtDato10.MaxLength = 10
+        Me.txtDato10.Name = "txtDato10"
+        Me.txtDato10.Size = New System.Drawing.Size(81, 20)
+        Me.txtDato10.TabIndex = 25
+        Me.txtDato10.Text = "0"
+        Me.txtDato10.Value = 0
+        Me.txtDato10.ValueType = Janus.Windows.GridEX.NumericEditValueType.Double
+        '
+        'Label11
+        '
+        Me.Label11.AutoSize = True
+        Me.Label11.Location = New System.Drawing.Point(12, 319)
+        Me.Label11.Name = "Label11"
+        Me.Label11.TabIndex = 26
+        Me.Label11.Text = "Condizioni di consegna"
+        '
+        'txtDato11
+        '
+        Me.txtDato11.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato11.Location = New System.Drawing.Point(190, 316)
+        Me.txtDato11.MaxLength = 1
+        Me.txtDato11.Name = "txtDato11"
+        Me.txtDato11.Size = New System.Drawing.Size(33, 20)
+        Me.txtDato11.TabIndex = 27
+        Me.txtDato11.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp11
+        '
+        Me.cmdHelp11.Location = New System.Drawing.Point(229, 316)
+        Me.cmdHelp11.Name = "cmdHelp11"
+        Me.cmdHelp11.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp11.TabIndex = 28
+        '
+        'Label12
+        '
+        Me.Label12.AutoSize = True
+        Me.Label12.Location = New System.Drawing.Point(12, 345)
+        Me.Label12.Name = "Label12"
+        Me.Label12.TabIndex = 29
+        Me.Label12.Text = "Modo di trasporto"
+        '
+        'txtDato12
+        '
+        Me.txtDato12.DecimalDigits = 0
+        Me.txtDato12.TextAlignment = Janus.Windows.GridEX.TextAlignment.Center
+        Me.txtDato12.Location = New System.Drawing.Point(190, 342)
+        Me.txtDato12.MaxLength = 1
+        Me.txtDato12.Name = "txtDato12"
+        Me.txtDato12.Size = New System.Drawing.Size(33, 20)
+        Me.txtDato12.TabIndex = 30
+        Me.txtDato12.Text = "0"
+        Me.txtDato12.Value = 0
+        Me.txtDato12.ValueType = Janus.Windows.GridEX.NumericEditValueType.Double
+        '
+        'cmdHelp12
+        '
+        Me.cmdHelp12.Location = New System.Drawing.Point(229, 342)
+        Me.cmdHelp12.Name = "cmdHelp12"
+        Me.cmdHelp12.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp12.TabIndex = 31
+        '
+        'Label13
+        '
+        Me.Label13.AutoSize = True
+        Me.Label13.Location = New System.Drawing.Point(12, 371)
+        Me.Label13.Name = "Label13"
+        Me.Label13.TabIndex = 32
+        Me.Label13.Text = "Paese di provenienza"
+        '
+        'txtDato13
+        '
+        Me.txtDato13.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato13.Location = New System.Drawing.Point(190, 368)
+        Me.txtDato13.MaxLength = 2
+        Me.txtDato13.Name = "txtDato13"
+        Me.txtDato13.Size = New System.Drawing.Size(33, 20)
+        Me.txtDato13.TabIndex = 33
+        Me.txtDato13.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp13
+        '
+        Me.cmdHelp13.Location = New System.Drawing.Point(229, 368)
+        Me.cmdHelp13.Name = "cmdHelp13"
+        Me.cmdHelp13.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp13.TabIndex = 34
+        '
+        'Label14
+        '
+        Me.Label14.AutoSize = True
+        Me.Label14.Location = New System.Drawing.Point(12, 397)
+        Me.Label14.Name = "Label14"
+        Me.Label14.TabIndex = 35
+        Me.Label14.Text = "Paese di origine"
+        '
+        'txtDato14
+        '
+        Me.txtDato14.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato14.Location = New System.Drawing.Point(190, 394)
+        Me.txtDato14.MaxLength = 2
+        Me.txtDato14.Name = "txtDato14"
+        Me.txtDato14.Size = New System.Drawing.Size(33, 20)
+        Me.txtDato14.TabIndex = 36
+        Me.txtDato14.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp14
+        '
+        Me.cmdHelp14.Location = New System.Drawing.Point(229, 394)
+        Me.cmdHelp14.Name = "cmdHelp14"
+        Me.cmdHelp14.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp14.TabIndex = 37
+        '
+        'Label15
+        '
+        Me.Label15.AutoSize = True
+        Me.Label15.Location = New System.Drawing.Point(12, 423)
+        Me.Label15.Name = "Label15"
+        Me.Label15.TabIndex = 38
+        Me.Label15.Text = "Provincia di destinazione"
+        '
+        'txtDato15
+        '
+        Me.txtDato15.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtDato15.Location = New System.Drawing.Point(190, 420)
+        Me.txtDato15.MaxLength = 2
+        Me.txtDato15.Name = "txtDato15"
+        Me.txtDato15.Size = New System.Drawing.Size(33, 20)
+        Me.txtDato15.TabIndex = 39
+        Me.txtDato15.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'cmdHelp15
+        '
+        Me.cmdHelp15.Location = New System.Drawing.Point(229, 420)
+        Me.cmdHelp15.Name = "cmdHelp15"
+        Me.cmdHelp15.Size = New System.Drawing.Size(20, 20)
+        Me.cmdHelp15.TabIndex = 40
+        '
+        'cmdOK
+        '
+        Me.cmdOK.Location = New System.Drawing.Point(15, 450)
+        Me.cmdOK.Name = "cmdOK"
+        Me.cmdOK.Size = New System.Drawing.Size(91, 21)
+        Me.cmdOK.TabIndex = 41
+        Me.cmdOK.Text = "&Ok"
+        Me.cmdOK.VisualStyle = Janus.Windows.UI.VisualStyle.Office2007
+        '
+        'cmdCancel
+        '
+        Me.cmdCancel.Location = New System.Drawing.Point(112, 450)
+        Me.cmdCancel.Name = "cmdCancel"
+        Me.cmdCancel.Size = New System.Drawing.Size(91, 21)
+        Me.cmdCancel.TabIndex = 42
+        Me.cmdCancel.Text = "&Annulla"
+        Me.cmdCancel.VisualStyle = Janus.Windows.UI.VisualStyle.Office2007
+        '
+        'frmINTRA2Bis
+        '
+        Me.AcceptButton = Me.cmdOK
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.BackColor = System.Drawing.Color.White
+        Me.ClientSize = New System.Drawing.Size(471, 481)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.UiGroupBox1)
+        Me.Controls.Add(Me.cmdControlloVAT)
+        Me.Controls.Add(Me.cmdOK)
+        Me.Controls.Add(Me.cmdCancel)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.txtDato2)
+        Me.Controls.Add(Me.cmdHelp2)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.txtDato3)
+        Me.Controls.Add(Me.cmdHelp3)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.txtDenominazione)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.txtDato4)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.txtDato5)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.txtDato6)
+        Me.Controls.Add(Me.cmdHelp6)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.txtDato7)
+        Me.Controls.Add(Me.cmdHelp7)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.txtDato8)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.txtDato9)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.txtDato10)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.txtDato11)
+        Me.Controls.Add(Me.cmdHelp11)
+        Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.txtDato12)
+        Me.Controls.Add(Me.cmdHelp12)
+        Me.Controls.Add(Me.Label13)
+        Me.Controls.Add(Me.txtDato13)
+        Me.Controls.Add(Me.cmdHelp13)
+        Me.Controls.Add(Me.Label14)
+        Me.Controls.Add(Me.txtDato14)
+        Me.Controls.Add(Me.cmdHelp14)
+        Me.Controls.Add(Me.Label15)
+        Me.Controls.Add(Me.txtDato15)
+        Me.Controls.Add(Me.cmdHelp15)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Name = "frmINTRA2Bis"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Mod. INTRA-2 BIS"
+        CType(Me.UiGroupBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.UiGroupBox1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtDato2 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp2 As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtDato3 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp3 As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtDenominazione As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtDato4 As Janus.Windows.GridEX.EditControls.NumericEditBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtDato5 As Janus.Windows.GridEX.EditControls.NumericEditBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txtDato6 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp6 As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents txtDato7 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp7 As System.Windows.Forms.Button
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents txtDato8 As Janus.Windows.GridEX.EditControls.NumericEditBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents txtDato9 As Janus.Windows.GridEX.EditControls.NumericEditBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents txtDato10 As Janus.Windows.GridEX.EditControls.NumericEditBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents txtDato11 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp11 As System.Windows.Forms.Button
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents txtDato12 As Janus.Windows.GridEX.EditControls.NumericEditBox
+    Friend WithEvents cmdHelp12 As System.Windows.Forms.Button
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents txtDato13 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp13 As System.Windows.Forms.Button
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents txtDato14 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp14 As System.Windows.Forms.Button
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents txtDato15 As System.Windows.Forms.TextBox
+    Friend WithEvents cmdHelp15 As System.Windows.Forms.Button
+    Friend WithEvents cmdOK As Janus.Windows.EditControls.UIButton
+    Friend WithEvents cmdCancel As Janus.Windows.EditControls.UIButton
+    Friend WithEvents cmdControlloVAT As Janus.Windows.EditControls.UIButton
+    Friend WithEvents UiGroupBox1 As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents cmbTipoCompilazione As System.Windows.Forms.ComboBox
+End Class
