@@ -14,7 +14,7 @@ if [ ! -f "$dir/Dati2015.mdb" ]; then
 fi
 mkdir -p "$dir/Modelli"
 cp -n 002_Intrastat2015/src/Modelli/*.pdf "$dir/Modelli/"
-mono stubs/Servizi/bin/Debug/net48/Servizi.exe & servizi=$!
+mono stubs/Servizi/bin/Debug/net48/Servizi.exe 8731 & servizi=$!
 trap 'kill $servizi' EXIT
 if [ -n "${DISPLAY:-}" ]; then
   mono 002_Intrastat2015/src/bin/Debug/net48/Intrastat2015.exe

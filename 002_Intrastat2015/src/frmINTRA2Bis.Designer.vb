@@ -108,10 +108,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp2
         '
+        Me.cmdHelp2.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp2.Location = New System.Drawing.Point(229, 56)
         Me.cmdHelp2.Name = "cmdHelp2"
         Me.cmdHelp2.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp2.TabIndex = 3
+        Me.cmdHelp2.UseVisualStyleBackColor = False
         '
         'Label3
         '
@@ -133,10 +135,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp3
         '
+        Me.cmdHelp3.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp3.Location = New System.Drawing.Point(288, 82)
         Me.cmdHelp3.Name = "cmdHelp3"
         Me.cmdHelp3.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp3.TabIndex = 6
+        Me.cmdHelp3.UseVisualStyleBackColor = False
         '
         'cmdControlloVAT
         '
@@ -225,10 +229,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp6
         '
+        Me.cmdHelp6.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp6.Location = New System.Drawing.Point(236, 186)
         Me.cmdHelp6.Name = "cmdHelp6"
         Me.cmdHelp6.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp6.TabIndex = 16
+        Me.cmdHelp6.UseVisualStyleBackColor = False
         '
         'Label7
         '
@@ -250,10 +256,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp7
         '
+        Me.cmdHelp7.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp7.Location = New System.Drawing.Point(266, 212)
         Me.cmdHelp7.Name = "cmdHelp7"
         Me.cmdHelp7.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp7.TabIndex = 19
+        Me.cmdHelp7.UseVisualStyleBackColor = False
         '
         'Label8
         '
@@ -335,10 +343,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp11
         '
+        Me.cmdHelp11.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp11.Location = New System.Drawing.Point(229, 316)
         Me.cmdHelp11.Name = "cmdHelp11"
         Me.cmdHelp11.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp11.TabIndex = 28
+        Me.cmdHelp11.UseVisualStyleBackColor = False
         '
         'Label12
         '
@@ -363,10 +373,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp12
         '
+        Me.cmdHelp12.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp12.Location = New System.Drawing.Point(229, 342)
         Me.cmdHelp12.Name = "cmdHelp12"
         Me.cmdHelp12.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp12.TabIndex = 31
+        Me.cmdHelp12.UseVisualStyleBackColor = False
         '
         'Label13
         '
@@ -388,10 +400,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp13
         '
+        Me.cmdHelp13.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp13.Location = New System.Drawing.Point(229, 368)
         Me.cmdHelp13.Name = "cmdHelp13"
         Me.cmdHelp13.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp13.TabIndex = 34
+        Me.cmdHelp13.UseVisualStyleBackColor = False
         '
         'Label14
         '
@@ -413,10 +427,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp14
         '
+        Me.cmdHelp14.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp14.Location = New System.Drawing.Point(229, 394)
         Me.cmdHelp14.Name = "cmdHelp14"
         Me.cmdHelp14.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp14.TabIndex = 37
+        Me.cmdHelp14.UseVisualStyleBackColor = False
         '
         'Label15
         '
@@ -438,10 +454,12 @@ Partial Class frmINTRA2Bis
         '
         'cmdHelp15
         '
+        Me.cmdHelp15.BackColor = System.Drawing.SystemColors.Control
         Me.cmdHelp15.Location = New System.Drawing.Point(229, 420)
         Me.cmdHelp15.Name = "cmdHelp15"
         Me.cmdHelp15.Size = New System.Drawing.Size(20, 20)
         Me.cmdHelp15.TabIndex = 40
+        Me.cmdHelp15.UseVisualStyleBackColor = False
         '
         'cmdOK
         '
@@ -473,45 +491,45 @@ Partial Class frmINTRA2Bis
         Me.Controls.Add(Me.cmdControlloVAT)
         Me.Controls.Add(Me.cmdOK)
         Me.Controls.Add(Me.cmdCancel)
-        Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.txtDato2)
         Me.Controls.Add(Me.cmdHelp2)
-        Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.txtDato3)
         Me.Controls.Add(Me.cmdHelp3)
-        Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.txtDenominazione)
-        Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.txtDato4)
-        Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.txtDato5)
-        Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.txtDato6)
         Me.Controls.Add(Me.cmdHelp6)
-        Me.Controls.Add(Me.Label7)
         Me.Controls.Add(Me.txtDato7)
         Me.Controls.Add(Me.cmdHelp7)
-        Me.Controls.Add(Me.Label8)
         Me.Controls.Add(Me.txtDato8)
-        Me.Controls.Add(Me.Label9)
         Me.Controls.Add(Me.txtDato9)
-        Me.Controls.Add(Me.Label10)
         Me.Controls.Add(Me.txtDato10)
-        Me.Controls.Add(Me.Label11)
         Me.Controls.Add(Me.txtDato11)
         Me.Controls.Add(Me.cmdHelp11)
-        Me.Controls.Add(Me.Label12)
         Me.Controls.Add(Me.txtDato12)
         Me.Controls.Add(Me.cmdHelp12)
-        Me.Controls.Add(Me.Label13)
         Me.Controls.Add(Me.txtDato13)
         Me.Controls.Add(Me.cmdHelp13)
-        Me.Controls.Add(Me.Label14)
         Me.Controls.Add(Me.txtDato14)
         Me.Controls.Add(Me.cmdHelp14)
-        Me.Controls.Add(Me.Label15)
         Me.Controls.Add(Me.txtDato15)
         Me.Controls.Add(Me.cmdHelp15)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.Label13)
+        Me.Controls.Add(Me.Label14)
+        Me.Controls.Add(Me.Label15)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Name = "frmINTRA2Bis"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent

@@ -22,6 +22,7 @@ Public Class frmImportaCSV
         Try
             MsgBox("Righi importati: " & ImportaFile(txtFile.Text), MsgBoxStyle.Information, Me.Text)
             Me.Close()
+            Me.Dispose()
         Catch ex As Exception
             MsgBox("Errore durante l'importazione del file. " & ex.Message, MsgBoxStyle.Exclamation, Me.Text)
         End Try
@@ -29,6 +30,7 @@ Public Class frmImportaCSV
 
     Private Sub cmdEsci_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEsci.Click
         Me.Close()
+        Me.Dispose()
     End Sub
 
     ''' <summary>

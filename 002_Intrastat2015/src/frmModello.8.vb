@@ -244,6 +244,16 @@ Errore:
     End Sub
 
     ''' <summary>
+    ''' The row commands act on the section of the current tab, so they are enabled only on the four
+    ''' section tabs.
+    ''' </summary>
+    Private Sub tabModello_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabModello.SelectedIndexChanged
+        For Each Comando As Janus.Windows.UI.CommandBars.UICommand In New Janus.Windows.UI.CommandBars.UICommand() {cmdInserisci, cmdInserisciFT, cmdInserisciCliFor, cmdModifica, cmdElimina, cmdEliminaQuadro, UiCommand10}
+            Comando.IsEnabled = tabModello.SelectedIndex > 0
+        Next
+    End Sub
+
+    ''' <summary>
     ''' A double-click edits the row, as the "Modifica Rigo" command does on the current tab.
     ''' </summary>
     Private Sub rptcLista_RowDoubleClick(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.RowActionEventArgs) Handles rptcListaBis.RowDoubleClick, rptcListaTer.RowDoubleClick, rptcListaQuater.RowDoubleClick, rptcListaQuinquies.RowDoubleClick

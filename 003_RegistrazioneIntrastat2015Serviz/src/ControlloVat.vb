@@ -12,7 +12,7 @@ Namespace Global.clsControlloVAT2015
             Dim Risposta As New XmlDocument
             ErrorePIVA = ""
             Try
-                Dim Richiesta As HttpWebRequest = WebRequest.Create(ConfigurationManager.AppSettings("ServizioVIES"))
+                Dim Richiesta As HttpWebRequest = WebRequest.Create(RegistrazioneIntrastat2015.Impostazione("ServizioVIES"))
                 Richiesta.Method = "POST"
                 Richiesta.ContentType = "text/xml; charset=utf-8"
                 Richiesta.Headers.Add("SOAPAction", """""")

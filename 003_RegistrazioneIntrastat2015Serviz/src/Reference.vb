@@ -49,7 +49,7 @@ Partial Public Class ServizioAttivazioniIntra2015
     '''<remarks/>
     Public Sub New()
         MyBase.New
-        Me.Url = System.Configuration.ConfigurationManager.AppSettings("ServizioAttivazioniIntra2015")
+        Me.Url = Impostazione("ServizioAttivazioniIntra2015")
     End Sub
 
     '''<remarks/>

@@ -38,6 +38,7 @@ Module Servizi
             If Corpo.Contains("<soap:Fault>") Then Stato = 500
             Dim Dati() As Byte = Text.Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body>" & Corpo & "</soap:Body></soap:Envelope>")
             Contesto.Response.StatusCode = Stato
+            Contesto.Response.KeepAlive = False
             Contesto.Response.ContentType = "text/xml; charset=utf-8"
             Contesto.Response.OutputStream.Write(Dati, 0, Dati.Length)
             Contesto.Response.Close()
