@@ -59,7 +59,7 @@ Errore:
     ''' Fills the section table (named as Salva reads it) with the rows of the return, also when
     ''' there are none, so new rows have the table's columns; binds the grid and counts the rows.
     ''' </summary>
-    Private Sub CaricaQuadro(ByVal da As Object, ByVal ds As DataSet, ByVal Griglia As Janus.Windows.GridEX.GridEX, ByVal Tabella As String, ByVal Id As Long)
+    Private Sub CaricaQuadro(ByVal da As ADODB.OleDbDataAdapter, ByVal ds As DataSet, ByVal Griglia As Janus.Windows.GridEX.GridEX, ByVal Tabella As String, ByVal Id As Long)
         Dim rs As New ADODB.Recordset
         Dim Importo As Double
 

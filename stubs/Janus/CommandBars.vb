@@ -167,19 +167,20 @@ Namespace Janus.Windows.UI.CommandBars
                 Next
                 it = dd
             Else
-                If menu Then it = New ToolStripMenuItem Else it = New ToolStripButton
+                ' Tool-bar buttons show the command's name: the pictures the stand-in has are blank.
+                If menu Then it = New ToolStripMenuItem Else it = New ToolStripButton With {.DisplayStyle = ToolStripItemDisplayStyle.Text}
                 AddHandler it.Click, Sub() If m.IsEnabled Then fire(inst)
                 Dim sc As Shortcut = If(inst.Shortcut <> Shortcut.None, inst.Shortcut, m.Shortcut)
                 If menu AndAlso sc <> Shortcut.None Then CType(it, ToolStripMenuItem).ShortcutKeyDisplayString = New KeysConverter().ConvertToString(CType(sc, Keys))
             End If
             it.Name = inst.Name
             it.Text = If(String.IsNullOrEmpty(inst.Text), m.Text, inst.Text)
-            Dim tip As String = If(String.IsNullOrEmpty(inst.ToolTipText), m.ToolTipText, inst.ToolTipText)
-            If Not String.IsNullOrEmpty(tip) Then it.ToolTipText = tip
             If ImageList IsNot Nothing Then
                 If m.ImageIndex >= 0 AndAlso m.ImageIndex < ImageList.Images.Count Then it.Image = ImageList.Images(m.ImageIndex)
                 If Not String.IsNullOrEmpty(m.ImageKey) AndAlso ImageList.Images.ContainsKey(m.ImageKey) Then it.Image = ImageList.Images(m.ImageKey)
             End If
+            Dim tip As String = If(String.IsNullOrEmpty(inst.ToolTipText), m.ToolTipText, inst.ToolTipText)
+            If Not String.IsNullOrEmpty(tip) Then it.ToolTipText = tip
             it.Enabled = m.IsEnabled
             m.Items.Add(it)
             Return it
@@ -220,6 +221,7 @@ Namespace Janus.Windows.UI.CommandBars
         End Sub
 
         Private Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+            Font = Control.DefaultFont
             Items.Clear()
             For Each c As UICommand In Commands
                 Items.Add(CommandManager.Voce(c, CommandBarType <> CommandBarType.ToolBar, AddressOf Fire))
@@ -258,7 +260,7 @@ Namespace Janus.Windows.UI.CommandBars
         End Sub
     End Class
 
-    ''' <summary>The band holding the command bars, one row each in RowIndex order.</summary>
+    ''' <summary>The band holding the command bars, one row each in the order added.</summary>
     Public Class UIRebar
         Inherits Panel
         Implements System.ComponentModel.ISupportInitialize
@@ -273,7 +275,6 @@ Namespace Janus.Windows.UI.CommandBars
                 b.Location = New Point(0, y)
                 y += b.Height
             Next
-            If CommandBars.Count > 0 Then Height = y
         End Sub
 
         Private Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit

@@ -95,7 +95,7 @@ Namespace Janus.Windows.GridEX
 
     Public Class GridEXColumn
         Friend Grid As GridEX, Col As DataGridViewColumn, Check As Boolean
-        Private mDataMember, mFormat As String
+        Private mDataMember, mFormat As String, mWidth As Integer = 100
         Public ReadOnly Property Key As String
         Public Property SortIndicator As SortIndicator
         Public Property FormatMode As FormatMode
@@ -111,15 +111,15 @@ Namespace Janus.Windows.GridEX
                 Return Col.Visible
             End Get
             Set(ByVal value As Boolean)
-                Col.Visible = value
+                Col.Visible = value : Grid.Adatta()
             End Set
         End Property
         Public Property Width As Integer
             Get
-                Return Col.Width
+                Return mWidth
             End Get
             Set(ByVal value As Integer)
-                Col.Width = Math.Max(value, 5) : Col.FillWeight = Math.Max(value, 5)
+                mWidth = Math.Max(value, 5) : Col.Width = mWidth : Grid.Adatta()
             End Set
         End Property
         Public Property DataMember As String
@@ -303,7 +303,7 @@ Namespace Janus.Windows.GridEX
         Inherits DataGridView
 
         Private Tabella As New DataTable, Vista As DataView, mAllowEdit As InheritableBoolean
-        Private Vuoto As String = ""
+        Private Vuoto As String = "", mAutoResize As Boolean
         Friend Legato As Boolean, Corrente As Integer
         Public ReadOnly Property RootTable As GridEXTable
         Public ReadOnly Property SelectedItems As GridEXSelectedItemCollection
@@ -353,6 +353,7 @@ Namespace Janus.Windows.GridEX
             c.Col.DataPropertyName = Campo(c)
             c.Col.SortMode = DataGridViewColumnSortMode.Automatic
             Columns.Add(c.Col)
+            Adatta()
             Return c
         End Function
 
@@ -490,14 +491,28 @@ Namespace Janus.Windows.GridEX
             End Set
         End Property
 
+        ''' <summary>The column widths become shares of the grid width (done here: Mono's Fill mode counts hidden columns).</summary>
         Public Property ColumnAutoResize As Boolean
             Get
-                Return AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+                Return mAutoResize
             End Get
             Set(ByVal value As Boolean)
-                AutoSizeColumnsMode = If(value, DataGridViewAutoSizeColumnsMode.Fill, DataGridViewAutoSizeColumnsMode.None)
+                mAutoResize = value : Adatta()
             End Set
         End Property
+
+        Friend Sub Adatta()
+            Dim visibili = RootTable.Columns.Lista.FindAll(Function(c) c.Visible), totale As Integer = 0
+            If Not mAutoResize OrElse visibili.Count = 0 Then Exit Sub
+            visibili.ForEach(Sub(c) totale += c.Width)
+            Dim spazio As Integer = ClientSize.Width - If(RowHeadersVisible, RowHeadersWidth, 0) - SystemInformation.VerticalScrollBarWidth - 2
+            visibili.ForEach(Sub(c) c.Col.Width = Math.Max(5, spazio * c.Width \ totale))
+        End Sub
+
+        Protected Overrides Sub OnSizeChanged(ByVal e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            Adatta()
+        End Sub
 
         Public Property BuiltInTexts(ByVal testo As GridEXBuiltInText) As String
             Get

@@ -181,10 +181,10 @@ Namespace Janus.Windows.Ribbon
 
         Public Overridable Property Visible As Boolean
             Get
-                Return Item.Available
+                Return Item.Visible
             End Get
             Set(ByVal value As Boolean)
-                Item.Available = value
+                Item.Visible = value
             End Set
         End Property
     End Class

@@ -8,6 +8,7 @@ Public Class AiutoTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         TestDatabase.Apri()
         Apritore = IO.Path.Combine(IO.Path.GetTempPath(), "Intrastat2015Test", Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Apritore)

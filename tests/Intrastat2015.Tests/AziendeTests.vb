@@ -7,6 +7,7 @@ Public Class AziendeTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         TestDatabase.Apri()
     End Sub
 
@@ -78,6 +79,11 @@ End Class
 ''' Data entered as the program enters it, for the tests of the screens that read it.
 ''' </summary>
 Public Module Registra
+
+    ''' <summary>The Italian number and date formats frmStart sets before anything else.</summary>
+    Public Sub Cultura()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+    End Sub
 
     ''' <summary>A new company saved by SalvaAnagraficha, which becomes the current one.</summary>
     Public Function Azienda(RagioneSociale As String, PartitaIVA As String, CodiceUA As String) As String

@@ -9,6 +9,7 @@ Public Class ConversioniTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         Precedente = GetSetting("Intrastat2014", "Costanti", "Connessione", "")
         Fatta = GetSetting("Intrastat2015", "Costanti", "Conversione2014", "No")
     End Sub

@@ -8,6 +8,7 @@ Public Class GestioneModelloTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         TestDatabase.Apri()
         basModulo.CodAnaAzienda = ""
     End Sub

@@ -8,6 +8,7 @@ Public Class ImportaFileTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         Cartella = IO.Path.GetDirectoryName(TestDatabase.Apri())
     End Sub
 
@@ -27,8 +28,11 @@ Public Class ImportaFileTests
         Testo = Dialoghi.Apri(
             Sub(f)
                 If TypeOf f Is frmImportaFile Then
-                    CType(f, frmImportaFile).txtImportCEE.PerformClick()
-                    f.Close()
+                    ' Clicked from the message loop, so the answers go on during the import.
+                    f.BeginInvoke(New MethodInvoker(Sub()
+                                                        CType(f, frmImportaFile).txtImportCEE.PerformClick()
+                                                        f.Close()
+                                                    End Sub))
                 Else
                     Global.Intrastat2015.My.MyProject.Forms.frmImportaFile.OpenFileDialog.FileName = File
                     f.DialogResult = DialogResult.OK

@@ -9,6 +9,7 @@ Public Class InvioTelematicoTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         Cartella = IO.Path.GetDirectoryName(TestDatabase.Apri())
         ' The folder dialog starts on the desktop, which is the database's folder here.
         Scrivania = Environment.GetEnvironmentVariable("XDG_DESKTOP_DIR")
@@ -63,6 +64,7 @@ Public Class InvioTelematicoTests
         ' Sent returns leave the list.
         Assert.That(F.rptcListaModelli.RowCount, [Is].EqualTo(0))
         Assert.That(F.txtNRiferimento.Text, [Is].EqualTo("3"))
+        Assert.That(F.udProgressivo.Text, [Is].EqualTo("02"))
     End Sub
 
     <Test>

@@ -7,6 +7,7 @@ Public Class RicercaTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         TestDatabase.Apri()
         Registra.Azienda("Rossi Srl", "01234567890", "AB12")
     End Sub

@@ -9,6 +9,7 @@ Public Class RiepiloghiTests
 
     <SetUp>
     Public Sub Prepara()
+        Registra.Cultura()
         Precedente = GetSetting("Intrastat2014", "Costanti", "Connessione", "")
         SaveSetting("Intrastat2014", "Costanti", "Connessione", "")
     End Sub

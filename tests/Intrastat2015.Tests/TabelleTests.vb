@@ -8,6 +8,7 @@ Public Class TabelleTests
 
     <SetUp>
     Public Sub Apri()
+        Registra.Cultura()
         TestDatabase.Apri()
         Dim Menu = Global.Intrastat2015.My.MyProject.Forms.frmModello.UiCommandBarMenu
         CType(Menu.Items("Tabelle1"), ToolStripMenuItem).DropDownItems("MODO_TRASP1").PerformClick()
