@@ -247,7 +247,7 @@ Errore:
     ''' The row commands act on the section of the current tab, so they are enabled only on the four
     ''' section tabs.
     ''' </summary>
-    Private Sub tabModello_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabModello.SelectedIndexChanged
+    Private Sub tabModello_SelectedTabChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabModello.SelectedTabChanged
         For Each Comando As Janus.Windows.UI.CommandBars.UICommand In New Janus.Windows.UI.CommandBars.UICommand() {cmdInserisci, cmdInserisciFT, cmdInserisciCliFor, cmdModifica, cmdElimina, cmdEliminaQuadro, UiCommand10}
             Comando.IsEnabled = tabModello.SelectedIndex > 0
         Next

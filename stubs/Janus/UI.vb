@@ -48,6 +48,12 @@ Namespace Janus.Windows.UI.Tab
         Implements System.ComponentModel.ISupportInitialize
         Public Property FirstTabOffset As Integer
         Public Property VisualStyle As TabVisualStyle
+        Public Event SelectedTabChanged As EventHandler
+
+        Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
+            MyBase.OnSelectedIndexChanged(e)
+            RaiseEvent SelectedTabChanged(Me, e)
+        End Sub
 
         Private Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
         End Sub
