@@ -29,8 +29,8 @@ Namespace Global.RegistrazioneIntrastat2015
 
         Private Sub Servizio_VerificaLicenzaCompleted(ByVal sender As Object, ByVal e As ServizioAttivazioniIntra2015.VerificaLicenzaCompletedEventArgs) Handles Servizio.VerificaLicenzaCompleted
             If e.Error Is Nothing AndAlso Not e.Cancelled Then
-                ' The answer replaces the stored expiry that Licenza2015 reads; no date means no licence.
-                SaveSetting("Intrastat2015", "Licenza", "Scadenza", e.Result & "")
+                ' The answer is the expiry that Licenza2015 reads; no date means no licence.
+                Licenza2015.Licenza2015.ScadenzaAttivazione = e.Result & ""
                 Licenza = IsDate(e.Result) AndAlso CDate(e.Result) >= Today
             End If
             Finito = True

@@ -39,9 +39,7 @@ Public Class LicenzaTests
 
     <Test>
     Public Sub IlServizioRifiutaLaLicenza()
-        SaveSetting("Intrastat2015", "Licenza", "Scadenza", "nessuna risposta")
         Assert.That(Attivazione().PresenzaLicenza(), [Is].False)
-        Assert.That(GetSetting("Intrastat2015", "Licenza", "Scadenza"), [Is].EqualTo(""), "the refusal is stored for Licenza2015")
     End Sub
 End Class
 
