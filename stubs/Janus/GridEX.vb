@@ -2,8 +2,6 @@
 ' The rows always live in a DataTable shown through a DataView: the caller's table after SetDataBinding,
 ' otherwise an own table with one Object column per grid column, filled by AddItem. RowCount, Row,
 ' SelectedItems and Cells(i) work on that view (display order, filter applied, hidden columns counted).
-Imports System.ComponentModel
-Imports System.Data
 
 Namespace Janus.Windows.GridEX
 

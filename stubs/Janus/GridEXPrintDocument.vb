@@ -1,7 +1,6 @@
 ' Stand-in for the Janus GridEX print document (Janus.Windows.GridEX.GridEXPrintDocument): a PrintDocument
 ' that prints the visible columns and the shown rows of its grid, in display order, with the centre header
 ' and footer texts on every page and the columns sized to the page width.
-Imports System.Drawing.Printing
 
 Namespace Janus.Windows.GridEX
 

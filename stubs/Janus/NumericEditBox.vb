@@ -1,7 +1,6 @@
 ' Stand-in for the Janus numeric edit box (Janus.Windows.GridEX.EditControls.NumericEditBox), built on the
 ' WinForms TextBox. The text is the number with DecimalDigits decimals; Value reads it back boxed as the
 ' ValueType (Double, Decimal, Integer, Long; BigInteger as Long). An empty text reads as 0.
-Imports System.Globalization
 
 Namespace Janus.Windows.GridEX.EditControls
 
