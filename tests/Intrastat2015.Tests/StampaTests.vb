@@ -63,59 +63,46 @@ Public Class StampaTests
         Return Enumerable.Range(1, Lettore.NumberOfPages).Select(Function(n) Text.Encoding.ASCII.GetString(Lettore.GetPageContent(n))).ToList()
     End Function
 
-    Private Function Inserisci(Tabella As String, ParamArray Campi() As Object) As Object
-        Dim Rs As New ADODB.Recordset
-        Rs.Open("SELECT * FROM " & Tabella & " WHERE ID=0", basModulo.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
-        Rs.AddNew()
-        For i = 0 To Campi.Length - 1 Step 2
-            Rs.Fields(Campi(i)).Value = Campi(i + 1)
-        Next
-        Rs.Update()
-        Inserisci = Rs.Fields("ID").Value
-        Rs.Close()
-    End Function
-
-    Private Function Frontespizio(Tipo As String) As Object
-        Return Inserisci("M_INTRA_FRONTESPIZIO", "RagioneSociale", "ROSSI SRL", "PartitaIVA", "01234567890", "TIPO", Tipo, "ANNO", "15", "PERIODICITA", "M", "PERIODO", "03",
-                         "CONTENUTOELENCHI", "0", "CASIPARTICOLARI", "0", "DelegatoPartitaIVA", "", "DelegatoRagioneSociale", "")
-    End Function
-
-    ' Row n sells 1000 + n euro to DE1234567nn.
-    Private Sub RigheBis(ID As Object, Righe As Integer)
+    ' A monthly return of a new company, saved through frmModello: Righe goods rows (INTRA-1 Bis) of
+    ' 1000 + n euro to DE 1234567nn, or Righe services corrections (INTRA-2 Quinquies) of 100.4 * n euro.
+    Private Function Modello(Tipo As String, Righe As Integer) As String
+        Registra.Azienda("ROSSI SRL", "01234567890", "AB12")
+        Dim M = Global.Intrastat2015.My.MyProject.Forms.frmModello
+        M.CostruisciModello(Tipo)
+        M.RichiamaModelloEsistente(0, Tipo)
+        M.optPeriodo1.Checked = True
+        M.udMese.Text = "03"
         For n = 1 To Righe
-            Inserisci("M_INTRA_1_BIS", "ID", ID, "ANNO", "15", "PERIODICITA", "M", "PERIODO", "03", "C01PROGRESSIVO", n, "C02STATO", "DE", "C03CODICEIVA", "DE1234567" & Format(n, "00"),
-                      "C04AMMONTAREEURO", 1000 + n, "C05NATURATRANS", "1", "C06NOMENCLATURA", "84713000", "C07MASSANETTA", 120, "C08UNITASUPPLEMENTARI", 3, "C09VALSTATEURO", 1001,
-                      "C10CONCONS", "E", "C11MODOTRASP", 3, "C12PAESEDEST", "DE", "C13PROVORIG", "MI")
+            basModulo.DatoImportoVecchio = 0
+            If Tipo = "C" Then
+                basModulo.DatoImportoNuovo = 1000 + n
+                M.AggiungiRiga(M.rptcListaBis, False, "DE", "1234567" & Format(n, "00"), 1000 + n, "1", "84713000", 120, 3, 1001, "E", 3, "DE", "MI", "Mensile per opzione")
+            Else
+                basModulo.DatoImportoNuovo = 100.4 * n
+                M.AggiungiRiga(M.rptcListaQuinquies, False, 1234, 15, 99, 2, "FR", "12345678" & n, 100.4 * n, 100.4 * n, "FT2015-0012" & n, "", "620100", "I - Istantanea", "B - Bonifico", "FR")
+            End If
         Next
-    End Sub
-
-    Private Sub RigaQuinquies(ID As Object, n As Integer, PartitaIVA As String, Euro As Double)
-        Inserisci("M_INTRA_2_QUINQUIES", "ID", ID, "ANNO", "15", "PERIODICITA", "M", "PERIODO", "03", "C01PROGRESSIVO", n, "C02SEZDOGANALE", 1234, "C03ANNO", 2015,
-                  "C04PROTOCOLLO", 99, "C05PROGSEZ3", 2, "C06STATO", "FR", "C07CODICEIVA", PartitaIVA, "C08AMMONTAREEURO", Euro, "C09AMMONTAREVALUTA", Euro,
-                  "C10NUMEROFT", "FT2015-0012" & n, "C11DATAFT", "", "C12CODICESERVIZIO", "620100", "C13MODEROGAZIONE", "I", "C14MODINCASSO", "B", "C15PAESEPAG", "FR")
-    End Sub
+        GetType(frmModello).GetMethod("Salva", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(M, Nothing)
+        Modello = M.lblID.Text
+        M.Dispose()
+    End Function
 
     <Test>
     Public Sub Intra1InUnPdfConFrontespizioRigheETotale()
-        Dim ID = Frontespizio("C")
-        RigheBis(ID, 2)
-        Assert.That(Stampa(ID, Modelli), [Is].True)
+        Assert.That(Stampa(Modello("C", 2), Modelli), [Is].True)
         Dim P = Pagine()
         Assert.That(P.Count, [Is].EqualTo(2))
-        Assert.That(P(0), Does.Contain("(01234567890)").And.Contain("(" & Format(Now, "dd/MM/yyyy") & ")"))
-        Assert.That(P(1), Does.Contain("DE123456701)").And.Contain("DE123456702)").And.Contain(FormatNumber(2003, 0) & ")"))
+        Assert.That(P(0), Does.Contain("(01234567890)").And.Contain("(" & Format(Now, "dd/MM/yyyy") & ")").And.Contain("(" & FormatNumber(2003, 0) & ")"))
+        Assert.That(P(1), Does.Contain("123456701)").And.Contain("123456702)").And.Contain(FormatNumber(2003, 0) & ")"))
     End Sub
 
     <Test>
     Public Sub Intra2InUnPdfConFrontespizioRigheETotale()
-        Dim ID = Frontespizio("A")
-        RigaQuinquies(ID, 1, "FR1234567890", 2500.4)
-        RigaQuinquies(ID, 2, "FR0987654321", 100.4)
-        Assert.That(Stampa(ID, Modelli), [Is].True)
+        Assert.That(Stampa(Modello("A", 2), Modelli), [Is].True)
         Dim P = Pagine()
         Assert.That(P.Count, [Is].EqualTo(2))
         Assert.That(P(0), Does.Contain("(01234567890)"))
-        Assert.That(P(1), Does.Contain("(FR1234567890)").And.Contain("(FT2015-00122)").And.Contain("(001234)").And.Contain(FormatNumber(2600.8, 0) & ")"))
+        Assert.That(P(1), Does.Contain("123456782)").And.Contain("(FT2015-00122)").And.Contain("(001234)").And.Contain(FormatNumber(301.2, 0) & ")"))
     End Sub
 
     <Test>
@@ -125,13 +112,11 @@ Public Class StampaTests
 
     <Test>
     Public Sub UndiciRigheDannoDuePagineDellAllegato()
-        Dim ID = Frontespizio("C")
-        RigheBis(ID, 11)
-        Stampa(ID, Modelli)
+        Stampa(Modello("C", 11), Modelli)
         Dim P = Pagine()
         Assert.That(P.Count, [Is].EqualTo(3))
         ' The full page leaves the total blank; the grand total of the 11 rows is on the last page.
-        Assert.That(P(1), Does.Contain("DE123456710)").And.Not.Contain("DE123456711)").And.Not.Contain(FormatNumber(11066, 0)))
-        Assert.That(P(2), Does.Contain("DE123456711)").And.Contain(FormatNumber(11066, 0) & ")"))
+        Assert.That(P(1), Does.Contain("123456710)").And.Not.Contain("123456711)").And.Not.Contain(FormatNumber(11066, 0)))
+        Assert.That(P(2), Does.Contain("123456711)").And.Contain(FormatNumber(11066, 0) & ")"))
     End Sub
 End Class
