@@ -111,8 +111,8 @@ Errore:
                 k = CInt(Mid(Colonna.ColumnName, 2, 2))
                 If k >= 2 And k - 2 <= UBound(Valori) Then
                     Valore = Valori(k - 2)
-                    ' An empty text stays empty in a text field and becomes Null in a numeric one.
-                    If Valore Is Nothing OrElse (Colonna.DataType IsNot GetType(String) AndAlso Trim(Valore & "") = "") Then Valore = DBNull.Value
+                    ' An empty text stays empty in a text field and becomes 0 in a numeric one, as the dialogs leave it.
+                    If Colonna.DataType IsNot GetType(String) AndAlso Trim(Valore & "") = "" Then Valore = 0 Else If Valore Is Nothing Then Valore = DBNull.Value
                     dr(Colonna) = Valore
                 End If
             End If

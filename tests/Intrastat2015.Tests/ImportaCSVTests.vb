@@ -37,7 +37,7 @@ Public Class ImportaCSVTests
         Assert.That(Rs("C02STATO").Value & Rs("C03CODICEIVA").Value & Rs("C06NOMENCLATURA").Value & Rs("C12PAESEDEST").Value, [Is].EqualTo("FR1234567890184713000FR"))
         Assert.That(Rs("C04AMMONTAREEURO").Value, [Is].EqualTo(1500))
         Rs.MoveNext()
-        Assert.That(Rs("C08UNITASUPPLEMENTARI").Value, [Is].EqualTo(DBNull.Value))
+        Assert.That(Rs("C08UNITASUPPLEMENTARI").Value, [Is].EqualTo(0))
         Assert.That(Rs("C13PROVORIG").Value & " " & Rs("TipoCompilazione").Value, [Is].EqualTo("TO Mensile per opzione"))
         Rs.Close()
     End Sub

@@ -64,8 +64,9 @@ Public Class StampaTests
     End Function
 
     ' A monthly return of a new company, saved through frmModello: Righe goods rows (INTRA-1 Bis) of
-    ' 1000 + n euro to DE 1234567nn, or Righe services corrections (INTRA-2 Quinquies) of 100.4 * n euro.
-    Private Function Modello(Tipo As String, Righe As Integer) As String
+    ' 1000 + n euro to DE 1234567nn, or Righe services corrections (INTRA-2 Quinquies) of 100.4 * n euro;
+    ' the lines of Csv are imported through frmImportaCSV into the section of tab Quadro.
+    Private Function Modello(Tipo As String, Righe As Integer, Optional Quadro As Integer = 0, Optional Csv As String = "") As String
         Registra.Azienda("ROSSI SRL", "01234567890", "AB12")
         Dim M = Global.Intrastat2015.My.MyProject.Forms.frmModello
         M.CostruisciModello(Tipo)
@@ -82,6 +83,12 @@ Public Class StampaTests
                 M.AggiungiRiga(M.rptcListaQuinquies, False, 1234, 15, 99, 2, "FR", "12345678" & n, 100.4 * n, 100.4 * n, "FT2015-0012" & n, "", "620100", "I - Istantanea", "B - Bonifico", "FR")
             End If
         Next
+        If Csv <> "" Then
+            Dim File = IO.Path.Combine(Environment.GetEnvironmentVariable("TEMP"), "righi.csv")
+            IO.File.WriteAllText(File, Csv)
+            M.tabModello.SelectedIndex = Quadro
+            Call New frmImportaCSV().ImportaFile(File)
+        End If
         GetType(frmModello).GetMethod("Salva", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(M, Nothing)
         Modello = M.lblID.Text
         M.Dispose()
@@ -103,6 +110,15 @@ Public Class StampaTests
         Assert.That(P.Count, [Is].EqualTo(2))
         Assert.That(P(0), Does.Contain("(01234567890)"))
         Assert.That(P(1), Does.Contain("123456782)").And.Contain("(FT2015-00122)").And.Contain("(001234)").And.Contain(FormatNumber(301.2, 0) & ")"))
+    End Sub
+
+    <Test>
+    Public Sub Intra2ConRigheDaCsvSenzaAmmontareInValuta()
+        ' Services from a partner in a euro state: the currency amount is left empty.
+        Assert.That(Stampa(Modello("A", 0, 3, "FR;12345678901;500;;FT1;010315;620100;I - Istantanea;B - Bonifico;FR" & vbCrLf), Modelli), [Is].True)
+        Dim P = Pagine()
+        Assert.That(P(0), Does.Contain("(01234567890)"))
+        Assert.That(P(1), Does.Contain("12345678901)").And.Contain(FormatNumber(500, 0) & ")"))
     End Sub
 
     <Test>
