@@ -57,6 +57,7 @@ Partial Public Class clsCreaModelli
 
         'Controllo esistenza modelli
         ApriDataBase(ConnnessioneVista)
+        Try
         EsistonoModelli = ControllaEsistenzaModelli(Path)
         ' Without the templates no query runs: the connection just opened is closed and False is
         ' returned.
@@ -1163,6 +1164,14 @@ Partial Public Class clsCreaModelli
         ' Returns True whenever the templates exist, even when no data was found and nothing was
         ' printed.
         Return EsistonoModelli
+        Finally
+            If Rec IsNot Nothing AndAlso Rec.State <> ADODB.ObjectStateEnum.adStateClosed Then Rec.Close()
+            Rec = Nothing
+            If Base IsNot Nothing Then
+                Base.Close()
+                Base = Nothing
+            End If
+        End Try
     End Function
 
 

@@ -16,3 +16,8 @@ End Enum
 Public Enum CursorLocationEnum
     adUseServer = 2
 End Enum
+
+Public Enum ObjectStateEnum
+    adStateClosed = 0
+    adStateOpen = 1
+End Enum

@@ -17,6 +17,7 @@ Public Class Recordset
     Private RowId As New List(Of Long)
     Private Modificati As New HashSet(Of Integer)
     Private Nuovo As Boolean
+    Private Aperto As Boolean
     Private Pos As Integer
 
     Public Sub Open(Source As String, ActiveConnection As Connection, Optional CursorType As CursorTypeEnum = CursorTypeEnum.adOpenForwardOnly,
@@ -25,6 +26,7 @@ Public Class Recordset
         Cn = ActiveConnection
         If Cn.Cartella IsNot Nothing Then
             LeggiTesto(Regex.Match(Source, "FROM\s+(\[([^\]]+)\]|(\S+))", RegexOptions.IgnoreCase))
+            Aperto = True
             Exit Sub
         End If
         Dim Sql = Connection.Jet(Source)
@@ -48,6 +50,7 @@ Public Class Recordset
                 RowId.Add(If(Tab.Success, R.GetInt64(0), 0))
             End While
         End Using
+        Aperto = True
     End Sub
 
     ' Jet text driver: the file named in FROM, laid out by the folder's schema.ini.
@@ -87,8 +90,14 @@ Public Class Recordset
 
     Public Sub Close() Implements _Recordset.Close
         Nomi.Clear() : Tipi.Clear() : Righe.Clear() : RowId.Clear() : Modificati.Clear()
-        Tabella = Nothing : Nuovo = False : Pos = 0
+        Tabella = Nothing : Nuovo = False : Pos = 0 : Aperto = False
     End Sub
+
+    Public ReadOnly Property State As ObjectStateEnum
+        Get
+            Return If(Aperto, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+        End Get
+    End Property
 
     Public ReadOnly Property EOF As Boolean
         Get
