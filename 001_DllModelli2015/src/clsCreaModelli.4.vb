@@ -98,12 +98,12 @@ Partial Public Class clsCreaModelli
                 .ShowTextAt(286, 774, Dato(38))   'NUMERO
                 .ShowTextAt(286, 731, Dato(39))   'SEZIONALE
                 .ShowTextAt(286, 610, Dato(40))   'DESTINAZIONE
-                .ShowTextAt(286, 537, Dato(41))   'DESCRIZIONE
-                If Len(Dato(42)) > 12 Then
+                If Len(Dato(41)) > 12 Then
                     .UseFont(IdFont, 7.5F)
                 End If
-                .ShowTextAt(286, 465, Dato(42))   'NATURA
+                .ShowTextAt(286, 537, Dato(41))   'DESCRIZIONE
                 .UseFont(IdFont, 8)
+                .ShowTextAt(286, 465, Dato(42))   'NATURA
                 .ShowTextAt(286, 380, Dato(43))   'IMPONIBILE
                 .ShowTextAt(286, 280, Dato(44))   'IVA
                 .ShowTextAt(286, 200, Dato(45))   'DETRAIBILITA
@@ -203,12 +203,12 @@ Partial Public Class clsCreaModelli
                 .ShowTextAt(468, 774, Dato(108))   'NUMERO
                 .ShowTextAt(468, 731, Dato(109))   'SEZIONALE
                 .ShowTextAt(468, 610, Dato(110))   'DESTINAZIONE
-                .ShowTextAt(468, 537, Dato(111))   'DESCRIZIONE
-                If Len(Dato(112)) > 12 Then
+                If Len(Dato(111)) > 12 Then
                     .UseFont(IdFont, 7.5F)
                 End If
-                .ShowTextAt(468, 465, Dato(112))   'NATURA
+                .ShowTextAt(468, 537, Dato(111))   'DESCRIZIONE
                 .UseFont(IdFont, 8)
+                .ShowTextAt(468, 465, Dato(112))   'NATURA
                 .ShowTextAt(468, 380, Dato(113))   'IMPONIBILE
                 .ShowTextAt(468, 280, Dato(114))   'IVA
                 .ShowTextAt(468, 200, Dato(115))   'DETRAIBILITA
