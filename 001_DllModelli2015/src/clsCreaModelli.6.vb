@@ -135,7 +135,7 @@ Partial Public Class clsCreaModelli
             PDFTool.ShowTextAt(286, 575, Dato(51))
             PDFTool.ShowTextAt(286, 485, Dato(52))
             PDFTool.ShowTextAt(286, 445, Dato(53))
-            If Len(Dato(53)) > 12 Then
+            If Len(Dato(54)) > 12 Then
 
                 'Insert Text  
                 PDFTool.UseFont(fonti, 7)
@@ -254,7 +254,7 @@ Partial Public Class clsCreaModelli
             PDFTool.ShowTextAt(390, 575, Dato(111))
             PDFTool.ShowTextAt(390, 485, Dato(112))
             PDFTool.ShowTextAt(390, 445, Dato(113))
-            If Len(Dato(113)) > 12 Then
+            If Len(Dato(114)) > 12 Then
 
                 'Insert Text  
                 PDFTool.UseFont(fonti, 7)
@@ -283,7 +283,7 @@ Partial Public Class clsCreaModelli
             PDFTool.ShowTextAt(416, 575, Dato(126))
             PDFTool.ShowTextAt(416, 485, Dato(127))
             PDFTool.ShowTextAt(416, 445, Dato(128))
-            If Len(Dato(128)) > 12 Then
+            If Len(Dato(129)) > 12 Then
 
                 'Insert Text  
                 PDFTool.UseFont(fonti, 7)
@@ -312,7 +312,7 @@ Partial Public Class clsCreaModelli
             PDFTool.ShowTextAt(442, 575, Dato(141))
             PDFTool.ShowTextAt(442, 485, Dato(142))
             PDFTool.ShowTextAt(442, 445, Dato(143))
-            If Len(Dato(143)) > 12 Then
+            If Len(Dato(144)) > 12 Then
 
                 'Insert Text  
                 PDFTool.UseFont(fonti, 7)
@@ -341,7 +341,7 @@ Partial Public Class clsCreaModelli
             PDFTool.ShowTextAt(468, 575, Dato(156))
             PDFTool.ShowTextAt(468, 485, Dato(157))
             PDFTool.ShowTextAt(468, 445, Dato(158))
-            If Len(Dato(158)) > 12 Then
+            If Len(Dato(159)) > 12 Then
 
                 'Insert Text  
                 PDFTool.UseFont(fonti, 7)
