@@ -178,6 +178,7 @@ Converti:
         Catch ex As Exception
             VerificaEsistenzaTabella = False
         End Try
+        If Rs.State = 1 Then Rs.Close()
         Rs = Nothing
     End Function
 End Module
