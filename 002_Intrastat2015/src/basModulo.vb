@@ -311,9 +311,9 @@ Errore:
         If Minore = True Then
             If MajV < MajN Then
                 ControlloVersione = True
-            ElseIf MinV < MinN Then
+            ElseIf MinV < MinN And MajV = MajN Then
                 ControlloVersione = True
-            ElseIf RevV < RevN Then
+            ElseIf RevV < RevN And MajV = MajN And MinV = MinN Then
                 ControlloVersione = True
             End If
         Else
@@ -513,7 +513,7 @@ Errore:
 
         ' Each single quote found is doubled, and the index skips the copy just inserted so it is
         ' not doubled again.
-        For Appoggio = 1 To Len(Par)
+        For Appoggio = 1 To Len(Par) * 2
             If Mid(Par, Appoggio, 1) = "'" Then
                 Par = Left(Par, Appoggio) & "'" & Mid(Par, Appoggio + 1)
                 Appoggio = Appoggio + 1
