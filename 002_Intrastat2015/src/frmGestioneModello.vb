@@ -196,8 +196,9 @@ ERRORE:
             rsc.Open("SELECT * FROM [SEZIONI_DOGANALI] WHERE CODICE='" & FmtSQLPar(txtSezioneDoganale.Text) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             If rsc.EOF Then
                 MsgBox("Il campo 'Sezione doganale' inesistente in archivio.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Controllo")
-                txtProgressivoSede.Focus()
+                txtSezioneDoganale.Focus()
                 ControllaDati = False
+                rsc.Close()
             Else
                 rsc.Close()
             End If
@@ -208,8 +209,9 @@ ERRORE:
                         rsc.Open("SELECT * FROM [SEZIONI_DOGANALI] WHERE CODICE='" & FmtSQLPar(txtSezioneDoganale.Text) & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                         If rsc.EOF Then
                             MsgBox("Il campo 'Sezione doganale' inesistente in archivio.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Controllo")
-                            txtProgressivoSede.Focus()
+                            txtSezioneDoganale.Focus()
                             ControllaDati = False
+                            rsc.Close()
                         Else
                             rsc.Close()
                         End If
@@ -549,6 +551,7 @@ On Error GoTo ERRORE
             rsm.Update()
             rsm.MoveNext()
         Loop
+        rsm.Close()
         MsgBox("Dati anagrafici aggiornati.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Dati anagrafici")
         Exit Sub
 
