@@ -82,7 +82,7 @@ Public Class frmINTRA1Bis
                     Me.Dispose()
                 End If
             Case Else
-                Me.DialogResult = Windows.Forms.DialogResult.Cancel
+                Me.DialogResult = Windows.Forms.DialogResult.None
         End Select
     End Sub
     Private Sub Salva()
@@ -205,7 +205,7 @@ Public Class frmINTRA1Bis
     ''' </summary>
     Private Function ControllaDati() As Boolean
         ' Any runtime error, such as a failed query, is reported and execution resumes at the next
-        ' statement. The result then stays True unless a later check sets it to False.
+        ' statement. The result is then False, so the row is not saved.
         On Error GoTo Errore
         Dim rs As New ADODB.Recordset
         ControllaDati = True
@@ -438,6 +438,7 @@ Public Class frmINTRA1Bis
         Exit Function
 Errore:
         GestioneERRORE(Me.Text)
+        ControllaDati = False
         Resume Next
     End Function
     ''' <summary>
@@ -509,7 +510,7 @@ Errore:
     Private Sub frmINTRA1Bis_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' When editing, Rigo has already filled the list. Adding the items here as well would
         ' duplicate them.
-        If Not Modifica Then
+        If Not Modifica AndAlso cmbTipoCompilazione.Items.Count = 0 Then
             cmbTipoCompilazione.Items.AddRange(New Object() {"Nessun controllo", "Trimestrale", "Mensile per opzione", "Mensile minore 20 milioni di euro", "Mensile maggiore 20 milioni di euro", "Mensile solo dati statistici minore 20 milioni di euro", "Mensile solo dati statistici maggiore 20 milioni di euro"})
             cmbTipoCompilazione.Text = frmModello.cmbTipoCompilazione.Text
         End If
