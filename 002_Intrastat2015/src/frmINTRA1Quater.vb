@@ -304,7 +304,7 @@ Errore:
 
         ' Cancel leaves Dato untouched, including Dato(1).
         Case Else
-                DialogResult = Windows.Forms.DialogResult.Cancel
+                DialogResult = Windows.Forms.DialogResult.None
         End Select
 
 
