@@ -568,11 +568,11 @@ errGestione:
         Else
             MsgBox("Dati insufficienti per fare il controllo del codice iva.", vbExclamation, "Controllo Partita IVA Europeo")
 
-            If Not Trim(txtDato5.Text) = "" Then
+            If Trim(txtDato5.Text) = "" Then
                 txtDato5.Focus()
             End If
 
-            If Not Trim(txtDato6.Text) = "" Then
+            If Trim(txtDato6.Text) = "" Then
                 txtDato6.Focus()
             End If
 
