@@ -96,9 +96,9 @@ Public Class frmINTRA2Quinquies
                 Me.Close()
                 Me.Dispose()
 
-            ' Cancel on the prompt leaves Dato untouched and only sets DialogResult.
+            ' Cancel on the prompt leaves Dato untouched and keeps the form open.
             Case Else
-                Me.DialogResult = Windows.Forms.DialogResult.Cancel
+                Me.DialogResult = Windows.Forms.DialogResult.None
 
         End Select
 
@@ -198,15 +198,15 @@ Public Class frmINTRA2Quinquies
 
     Private Function ControllaDati() As Boolean
 
-        ' Errors jump to the handler, which reports them and resumes at the line after the one
-        ' that failed, so a check whose query fails does not stop the remaining checks.
+        ' Errors jump to the handler, which reports them and returns False, so a check whose
+        ' query fails stops the validation.
         On Error GoTo ERR_ControllaDati
 
         Dim rsAnagrafica As New Recordset
         Dim ErrCorr As Boolean = False
 
-        ' The result starts as True and becomes False only when a check below fails and leaves the
-        ' function.
+        ' The result starts as True and becomes False only when a check below fails or an error
+        ' occurs and leaves the function.
         ControllaDati = True
 
         If Trim(txtDato2.Text) = "" Then
@@ -368,7 +368,8 @@ Public Class frmINTRA2Quinquies
 ERR_ControllaDati:
 
         Call GestioneERRORE(Me.Text)
-        Resume Next
+        ControllaDati = False
+        Exit Function
 
     End Function
 
