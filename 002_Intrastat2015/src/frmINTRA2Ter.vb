@@ -102,7 +102,7 @@ Public Class frmINTRA2Ter
                 Exit Sub
             Case MsgBoxResult.Cancel
                 'rimani in finestra
-                Me.DialogResult = Windows.Forms.DialogResult.Cancel
+                Me.DialogResult = Windows.Forms.DialogResult.None
                 Exit Sub
         End Select
     End Sub
