@@ -78,6 +78,8 @@ Public Class frmImportaFile
         Dim CodiceAnagrafica As Boolean
         Dim ProgFile As Long = 1
         Dim Mese As String = ""
+        Dim rs1 As New ADODB.Recordset
+        Dim RSANA As New ADODB.Recordset
 
         NomeFile = ""
 
@@ -105,8 +107,6 @@ Public Class frmImportaFile
                             ' One recordset serves every table. Each Open is paired with a Close
                             ' before the next Open, because ADO refuses to open a recordset that
                             ' is already open.
-                            Dim rs1 As New ADODB.Recordset
-                            Dim RSANA As New ADODB.Recordset
                             CapitoloIntrastat = ""
 
                             Do
@@ -918,6 +918,11 @@ Public Class frmImportaFile
                 Catch ex As Exception
                     ' Any error, a failed conversion included, stops the import at the current
                     ' line. Rows already written by earlier lines stay in the database.
+                    If rs1.State <> ObjectStateEnum.adStateClosed Then
+                        If rs1.EditMode <> EditModeEnum.adEditNone Then rs1.CancelUpdate()
+                        rs1.Close()
+                    End If
+                    If RSANA.State <> ObjectStateEnum.adStateClosed Then RSANA.Close()
                     MsgBox("Errore durante la lettura del file. " & ex.Message, MsgBoxStyle.Exclamation, "Controllo file scambi,cee")
                     Me.Cursor = Cursors.Default
                     Me.Enabled = True

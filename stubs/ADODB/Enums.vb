@@ -21,3 +21,9 @@ Public Enum ObjectStateEnum
     adStateClosed = 0
     adStateOpen = 1
 End Enum
+
+Public Enum EditModeEnum
+    adEditNone = 0
+    adEditInProgress = 1
+    adEditAdd = 2
+End Enum

@@ -17,6 +17,7 @@ Public Class Recordset
     Private RowId As New List(Of Long)
     Private Modificati As New HashSet(Of Integer)
     Private Nuovo As Boolean
+    Private Originale As Object()
     Private Aperto As Boolean
     Private Pos As Integer
 
@@ -99,6 +100,13 @@ Public Class Recordset
         End Get
     End Property
 
+    Public ReadOnly Property EditMode As EditModeEnum
+        Get
+            If Nuovo Then Return EditModeEnum.adEditAdd
+            Return If(Modificati.Count > 0, EditModeEnum.adEditInProgress, EditModeEnum.adEditNone)
+        End Get
+    End Property
+
     Public ReadOnly Property EOF As Boolean
         Get
             Return Pos >= Righe.Count
@@ -131,6 +139,7 @@ Public Class Recordset
     End Property
 
     Friend Sub Scrivi(Indice As Integer, Valore As Object)
+        If Not Nuovo AndAlso Modificati.Count = 0 Then Originale = CType(Corrente.Clone(), Object())
         Corrente(Indice) = Connection.Converti(Valore, Tipi(Indice))
         Modificati.Add(Indice)
     End Sub
@@ -152,6 +161,17 @@ Public Class Recordset
                 End If
             End While
         End Using
+    End Sub
+
+    ' Drops the pending changes: a new row goes, an edited one gets its values back.
+    Public Sub CancelUpdate()
+        If Nuovo Then
+            Righe.RemoveAt(Pos) : RowId.RemoveAt(Pos)
+        ElseIf Modificati.Count > 0 Then
+            Righe(Pos) = Originale
+        End If
+        Modificati.Clear()
+        Nuovo = False
     End Sub
 
     ' Inserts the new row or updates the current one by rowid, then re-reads it as stored.
