@@ -13,8 +13,8 @@ Public Class frmInputAzienda
 
     Private Sub CaricaListaAziende()
 
-        ' After an error GestioneERRORE reports it and Resume Next goes on from the following
-        ' statement, so the cursor and Me.Enabled are still restored at the end.
+        ' After an error GestioneERRORE reports it and Resume L1 goes on from the end of the
+        ' routine, so the cursor and Me.Enabled are still restored.
         On Error GoTo L0
 
         Dim ConnMy As New ADODB.Recordset
@@ -79,6 +79,7 @@ Public Class frmInputAzienda
         If rptcLista.RowCount > 0 Then rptcLista.Row = 0
 
 
+L1:
         Cursor.Current = Cursors.Default
         Me.Enabled = True
 
@@ -86,7 +87,7 @@ Public Class frmInputAzienda
 
 L0:
         GestioneERRORE(Me.Text)
-        Resume Next
+        Resume L1
 
     End Sub
 
@@ -210,6 +211,7 @@ L0:
         Dim Riga As Janus.Windows.GridEX.GridEXRow
         Dim Stampa As frmRiepilogoTrimestri
 
+        If rptcLista.SelectedItems.Count = 0 Then Exit Sub
         Riga = rptcLista.SelectedItems(0).GetRow()
 
         Stampa = New frmRiepilogoTrimestri
@@ -226,6 +228,7 @@ L0:
         Dim Riga As Janus.Windows.GridEX.GridEXRow
         Dim Stampa As frmRiepilogoAnno
 
+        If rptcLista.SelectedItems.Count = 0 Then Exit Sub
         Riga = rptcLista.SelectedItems(0).GetRow()
 
         Stampa = New frmRiepilogoAnno

@@ -287,6 +287,12 @@ Namespace Janus.Windows.GridEX
                 Return New GridEXSelectedItem(Grid)
             End Get
         End Property
+        ''' <summary>One for the current row, none when the grid shows no rows.</summary>
+        Public ReadOnly Property Count As Integer
+            Get
+                Return If(Grid.RowCount = 0, 0, 1)
+            End Get
+        End Property
     End Class
 
     Public Class RowActionEventArgs
