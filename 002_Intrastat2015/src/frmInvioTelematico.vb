@@ -92,7 +92,7 @@ L0:
             rRsFile.Open("SELECT * FROM [M_INTRA_FRONTESPIZIO] WHERE " & strFiltroCodiceUA & " AND ANNO='15' AND PERIODICITA ='" & Periodicita & "' AND PERIODO='" & Periodo & "'" & StrFiltroMostrati & " ORDER BY TIPO", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
             Do While Not rRsFile.EOF
-                For I = 0 To 6
+                For I = 0 To 7
                     ArvFields(I) = ""
                 Next
 
@@ -1017,6 +1017,7 @@ L0:
                     End If
 
                     rRsInterna.Close()
+                    Conn.Close()
                 End If
             End If
         End If
