@@ -178,11 +178,12 @@ Partial Public Class frmModello
                   TabellaCorrente = Me.rptcListaBis
                   If TabellaCorrente.RowCount Then
                      ' With errors resumed, an empty selection makes SelectedItems(0) fail and
-                     ' leaves RigoCorrente Nothing, so the next line exits. This error mode stays
-                     ' in effect for the rest of the handler.
+                     ' leaves RigoCorrente Nothing, so the next line exits. This error mode is
+                     ' turned off again once the row has been read.
                      On Error Resume Next
                      Dim RigoCorrente As GridEXRow = TabellaCorrente.SelectedItems(0).GetRow
                      If RigoCorrente Is Nothing Then Exit Sub
+                     On Error GoTo 0
                      GoTo Modifica
 Modifica:
                      RiempiDati(TabellaCorrente)
@@ -202,6 +203,7 @@ Modifica:
                      On Error Resume Next
                      Dim RigoCorrente As GridEXRow = TabellaCorrente.SelectedItems(0).GetRow
                      If RigoCorrente Is Nothing Then Exit Sub
+                     On Error GoTo 0
                      GoTo Modifica1
 Modifica1:
                      RiempiDati(TabellaCorrente)
@@ -220,6 +222,7 @@ Modifica1:
                      On Error Resume Next
                      Dim RigoCorrente As GridEXRow = TabellaCorrente.SelectedItems(0).GetRow
                      If RigoCorrente Is Nothing Then Exit Sub
+                     On Error GoTo 0
                      GoTo Modifica2
 Modifica2:
                      RiempiDati(TabellaCorrente)
@@ -238,6 +241,7 @@ Modifica2:
                      On Error Resume Next
                      Dim RigoCorrente As GridEXRow = TabellaCorrente.SelectedItems(0).GetRow
                      If RigoCorrente Is Nothing Then Exit Sub
+                     On Error GoTo 0
                      GoTo Modifica3
 Modifica3:
                      RiempiDati(TabellaCorrente)
