@@ -91,6 +91,7 @@ Partial Public Class frmModello
             ' CLng makes sure only a number is placed into the SQL text.
             rsModulo.Open("SELECT * FROM M_INTRA_FRONTESPIZIO WHERE ID=" & CLng(lblID.Text) & "", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             If rsModulo.EOF = True Then
+                lblID.Text = ""
                 rsModulo.AddNew()
             End If
         End If
@@ -136,6 +137,7 @@ Partial Public Class frmModello
                 vetAnagrafica(10) = rsAna.Fields("ProgressivoSede").Value
             End If
         End If
+        rsAna.Close()
         ' These fields are always overwritten, so the header reflects the current registry data
         ' and not what was saved before.
         rsModulo.Fields("RagioneSociale").Value = vetAnagrafica(0)
@@ -389,10 +391,10 @@ Partial Public Class frmModello
             End If
             If (Me.rptcListaQuinquies.RowCount > 0) Then
                 Dim dr As DataRow
-                ' The grid row count assigned next replaces this value.
-                pgbTempo.Maximum = Me.dsQuiquies.Tables("M_INTRA_1_QUINQUIES").Rows.Count
-
+                ' The dataset row count assigned next replaces this value.
                 pgbTempo.Maximum = Me.rptcListaQuinquies.RowCount
+
+                pgbTempo.Maximum = Me.dsQuiquies.Tables("M_INTRA_1_QUINQUIES").Rows.Count
                 pgbTempo.Value = pgbTempo.Minimum
 
                 rsModulo.Open("SELECT * FROM M_INTRA_1_QUINQUIES", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
