@@ -50,7 +50,7 @@ Public Class frmRicerca
                 ' This is the only branch that fills the grid by data binding, not AddItem. The
                 ' SELECT column order CODICE, DESCRIZIONE, FULLTEXT lines up with the three grid
                 ' columns added below.
-                rptcListaCerca.BoundMode = Janus.Windows.GridEX.BoundMode.Unbound
+                rptcListaCerca.BoundMode = Janus.Windows.GridEX.BoundMode.Bound
                 rptcListaCerca.RootTable.HeaderLines = 1
                 rptcListaCerca.RootTable.Columns.Add("Codice")
                 rptcListaCerca.RootTable.Columns(0).Width = 30
