@@ -232,6 +232,7 @@ Public Class frmRiepilogoAnno
 
                 Ris.Close()
             Next
+            condb.Close()
         End If
     End Sub
 
