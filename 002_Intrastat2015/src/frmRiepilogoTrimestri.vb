@@ -403,6 +403,9 @@ Salta2C1:
         RsPeriodicità.Close()
 Salta3C1:
         rptcListaTabella.AddItem(Righe(4), ImponibileCdD, ImpostaCdD, ImponibileCdA, ImpostaCdA)
+        If ContDBAperti = True Then
+            cn.Close()
+        End If
     End Sub
 
     Private Sub cmdStampa_Click(sender As System.Object, e As System.EventArgs) Handles cmdStampa.Click
