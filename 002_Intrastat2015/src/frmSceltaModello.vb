@@ -35,6 +35,7 @@ Public Class frmSceltaModello
             Me.optModello1.Checked = False
         End If
 
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
         Exit Sub
 errScelta:
         basModulo.GestioneERRORE(Me.Text)
