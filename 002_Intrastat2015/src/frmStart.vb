@@ -74,6 +74,7 @@ Public NotInheritable Class frmStart
             Me.Enabled = True
             openfiledialogDatabase.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
             openfiledialogDatabase.ShowDialog()
+            Me.Enabled = False
             ' A cancelled dialog leaves FileName at its designer default "Dati2015.mdb", while a
             ' chosen file yields a full path, so an unchanged name ends the program.
             If openfiledialogDatabase.FileName <> "Dati2015.mdb" Then
