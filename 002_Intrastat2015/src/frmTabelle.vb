@@ -214,10 +214,11 @@ Public Class frmTabelle
         Exit Sub
 
 Errore:
-        ' Resume Next carries on after the failing statement, so the later steps still run,
-        ' including re-enabling the form.
+        ' After an error the cursor is restored and the form is re-enabled before leaving.
         GestioneERRORE(Me.Text)
-        Resume Next
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+        Me.Enabled = True
+        Exit Sub
     End Sub
 
     Private Sub Salva()
@@ -264,7 +265,7 @@ Errore:
 
 Errore:
         GestioneERRORE(Me.Text)
-        Resume Next
+        Exit Sub
     End Sub
 
     Private Function ControllaDati() As Boolean
