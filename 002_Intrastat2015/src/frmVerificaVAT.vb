@@ -49,6 +49,7 @@ Public Class frmVerificaVAT
         Dim lIVA As String = ""
         Dim lError As String = ""
         Dim ViaUscita As Boolean = False
+        Dim Controllati As Long = 0
 
         Dim rptcListaDITTEPARTNERControllo As Janus.Windows.GridEX.GridEX
         rptcListaDITTEPARTNERControllo = frmModello.rptcListaBis
@@ -56,6 +57,7 @@ Public Class frmVerificaVAT
         ' clicks start a second run.
         Me.Enabled = False
         Cursor.Current = Cursors.WaitCursor
+        Try
         Dim Continua As Boolean
         Select Case cLista
             Case "1"
@@ -135,6 +137,7 @@ Public Class frmVerificaVAT
 
                 End With
                 If Continua = True Then
+                    Controllati = Controllati + 1
                     ' The format check runs first, so only numbers that pass it are sent to the
                     ' online service.
                     If ControlloCodiceIVAEuropeo(lStato, lIVA) = False Then
@@ -185,7 +188,7 @@ Public Class frmVerificaVAT
 
             Select Case cLista
                 Case "1"
-                    frmModello.lblControlloPIVA1.Text = "Codici iva controllati: " & rptcListaDITTEPARTNERControllo.RowCount & " Errati: " & cPIVAErrate & " Corretti: " & rptcListaDITTEPARTNERControllo.RowCount - cPIVAErrate
+                    frmModello.lblControlloPIVA1.Text = "Codici iva controllati: " & Controllati & " Errati: " & cPIVAErrate & " Corretti: " & Controllati - cPIVAErrate
                     If cPIVAErrate > 0 Then
                         frmModello.lblControlloPIVA1.BackColor = Color.Red
                     Else
@@ -195,7 +198,7 @@ Public Class frmVerificaVAT
 
                 Case "2"
 
-                    frmModello.lblControlloPIVA2.Text = "Codici iva controllati: " & rptcListaDITTEPARTNERControllo.RowCount & " Errati: " & cPIVAErrate & " Corretti: " & rptcListaDITTEPARTNERControllo.RowCount - cPIVAErrate
+                    frmModello.lblControlloPIVA2.Text = "Codici iva controllati: " & Controllati & " Errati: " & cPIVAErrate & " Corretti: " & Controllati - cPIVAErrate
                     If cPIVAErrate > 0 Then
                         frmModello.lblControlloPIVA2.BackColor = Color.Red
                     Else
@@ -204,7 +207,7 @@ Public Class frmVerificaVAT
 
                 Case "3"
 
-                    frmModello.lblControlloPIVA3.Text = "Codici iva controllati: " & rptcListaDITTEPARTNERControllo.RowCount & " Errati: " & cPIVAErrate & " Corretti: " & rptcListaDITTEPARTNERControllo.RowCount - cPIVAErrate
+                    frmModello.lblControlloPIVA3.Text = "Codici iva controllati: " & Controllati & " Errati: " & cPIVAErrate & " Corretti: " & Controllati - cPIVAErrate
                     If cPIVAErrate > 0 Then
                         frmModello.lblControlloPIVA3.BackColor = Color.Red
                     Else
@@ -213,7 +216,7 @@ Public Class frmVerificaVAT
 
                 Case "4"
 
-                    frmModello.lblControlloPIVA4.Text = "Codici iva controllati: " & rptcListaDITTEPARTNERControllo.RowCount & " Errati: " & cPIVAErrate & " Corretti: " & rptcListaDITTEPARTNERControllo.RowCount - cPIVAErrate
+                    frmModello.lblControlloPIVA4.Text = "Codici iva controllati: " & Controllati & " Errati: " & cPIVAErrate & " Corretti: " & Controllati - cPIVAErrate
                     If cPIVAErrate > 0 Then
                         frmModello.lblControlloPIVA4.BackColor = Color.Red
                     Else
@@ -227,9 +230,11 @@ Public Class frmVerificaVAT
             UiStatusBar1.Panels.Item(0).Visible = False
 
         End If
+        Finally
         ' Reached for an empty grid too, so the form is always re-enabled.
         Me.Enabled = True
         Cursor.Current = Cursors.Default
+        End Try
     End Sub
 
     ''' <summary>
