@@ -78,10 +78,9 @@ Public Class frmINTRA1Quinquies
                 Salva()
                 Me.Close()
                 Me.Dispose()
-            ' Setting DialogResult on a modal form closes it without saving. Dato(1) is left
-            ' unchanged.
+            ' Cancel keeps the form open and leaves Dato(1) unchanged.
             Case Else
-                DialogResult = Windows.Forms.DialogResult.Cancel
+                DialogResult = Windows.Forms.DialogResult.None
         End Select
     End Sub
 

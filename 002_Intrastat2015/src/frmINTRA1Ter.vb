@@ -102,7 +102,7 @@ Public Class frmINTRA1Ter
 
             Case Else
 
-                Me.DialogResult = DialogResult.Cancel
+                Me.DialogResult = DialogResult.None
 
         End Select
 

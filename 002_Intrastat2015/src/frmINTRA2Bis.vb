@@ -68,7 +68,7 @@ Public Class frmINTRA2Bis
                     Me.Dispose()
                 End If
             Case Else
-                Me.DialogResult = Windows.Forms.DialogResult.Cancel
+                Me.DialogResult = Windows.Forms.DialogResult.None
         End Select
     End Sub
 

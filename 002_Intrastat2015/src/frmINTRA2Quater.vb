@@ -65,7 +65,7 @@ Public Class frmINTRA2Quater
                     Me.Dispose()
                 End If
             Case Else
-                Me.DialogResult = Windows.Forms.DialogResult.Cancel
+                Me.DialogResult = Windows.Forms.DialogResult.None
         End Select
     End Sub
 
