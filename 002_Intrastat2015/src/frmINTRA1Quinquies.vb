@@ -410,9 +410,9 @@ Errore:
             End If
         Else
             MsgBox("Dati insufficienti per fare il controllo del codice iva.", vbExclamation, "Controllo Partita IVA Europeo")
-            ' Focus goes to whichever field is filled, and txtDato7 wins when both tests match.
-            If Trim(txtDato6.Text) <> "" Then txtDato6.Focus()
-            If Trim(txtDato7.Text) <> "" Then txtDato7.Focus()
+            ' Focus goes to the empty field, and txtDato7 wins when both are empty.
+            If Trim(txtDato6.Text) = "" Then txtDato6.Focus()
+            If Trim(txtDato7.Text) = "" Then txtDato7.Focus()
         End If
         Me.Cursor = Cursors.Default
     End Sub

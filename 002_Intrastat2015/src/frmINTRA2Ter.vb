@@ -536,8 +536,8 @@ Errore:
             End If
         Else
             MsgBox("Dati insufficienti per fare il controllo del codice iva.", MsgBoxStyle.Exclamation, "Controllo Partita IVA Europeo")
-            If Trim(txtDato5.Text) <> "" Then txtDato5.Focus()
-            If Trim(txtDato6.Text) <> "" Then txtDato6.Focus()
+            If Trim(txtDato5.Text) = "" Then txtDato5.Focus()
+            If Trim(txtDato6.Text) = "" Then txtDato6.Focus()
         End If
         Cursor = Cursors.Default
     End Sub
