@@ -268,6 +268,7 @@ Public Class frmINTRA1Quater
 
 Errore:
         GestioneERRORE(Me.Text)
+        ControllaDati = False
         Resume Next
 
     End Function

@@ -329,10 +329,11 @@ Public Class frmINTRA1Quinquies
 
 
         Exit Function
-' Resume Next continues at the statement after the failing one. A database error therefore does
-' not set the result to False, and the checks carry on.
+' Resume Next continues at the statement after the failing one. A database error sets the result
+' to False, and the checks carry on.
 Errore:
         GestioneERRORE(Me.Text)
+        ControllaDati = False
         Resume Next
 
     End Function

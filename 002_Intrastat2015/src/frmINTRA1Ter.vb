@@ -464,6 +464,7 @@ Public Class frmINTRA1Ter
 errGestione:
 
         GestioneERRORE(Me.Text)
+        Errore = False
         Resume Next
 
     End Function

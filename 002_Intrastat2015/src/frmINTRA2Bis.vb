@@ -200,7 +200,7 @@ Public Class frmINTRA2Bis
         Exit Function
 Errore:
         GestioneERRORE(Me.Text)
-        Resume Next
+        Exit Function
     End Function
 
     ''' <summary>

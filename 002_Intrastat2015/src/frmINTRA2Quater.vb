@@ -252,9 +252,10 @@ Public Class frmINTRA2Quater
         End If
         Exit Function
 ' Resume Next goes on after the failing statement, so an archive error does not stop the checks.
-' The result stays True unless a later check sets it False.
+' The result is then False.
 Errore:
         Call GestioneERRORE(Me.Text)
+        ControllaDati = False
         Resume Next
     End Function
 

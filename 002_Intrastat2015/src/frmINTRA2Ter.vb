@@ -196,8 +196,8 @@ Public Class frmINTRA2Ter
 
     ''' <summary>
     ''' Checks run in order. The first one that fails shows a message, moves focus to the field and
-    ''' returns False. On a runtime error, GestioneERRORE reports it and Resume Next continues from
-    ''' the next statement, so the result stays True unless a later check fails.
+    ''' returns False. On a runtime error, GestioneERRORE reports it, the result becomes False and
+    ''' Resume Next continues from the next statement.
     ''' </summary>
     Private Function ControllaDati() As Boolean
         On Error GoTo Errore
@@ -454,6 +454,7 @@ Public Class frmINTRA2Ter
 
 Errore:
         GestioneERRORE(Text)
+        ControllaDati = False
         Resume Next
     End Function
 
