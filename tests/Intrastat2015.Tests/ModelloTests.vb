@@ -1,7 +1,8 @@
 ''' <summary>
 ''' frmModello as frmGestioneModello opens it: rows entered in the four sections (as the row dialogs
 ''' leave them, or through frmINTRA2Bis), saved with the button bar's Salva, and the return opened
-''' again; rows and a section deleted; frmINTRA2Bis refusing a row.
+''' again; rows and a section deleted; frmINTRA2Bis refusing a row; a row dialog that stays open
+''' when its save prompt is cancelled.
 ''' </summary>
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class ModelloTests
@@ -156,6 +157,37 @@ Public Class ModelloTests
         Assert.That(Registra.Conta("SELECT NRIGHE1 + NRIGHE3 FROM M_INTRA_FRONTESPIZIO WHERE ID=" & Id), [Is].EqualTo(1))
         R = Apri(Id, "C")
         Assert.That(R.rptcListaBis.RowCount & R.rptcListaBis.SelectedItems(0).GetRow.Cells(1).Value & R.rptcListaQuater.RowCount, [Is].EqualTo("1DE0"))
+    End Sub
+
+    <Test>
+    Public Sub RigoQuinquiesEliminatoDaUnModelloRiaperto()
+        Dim M = Apri(0, "C")
+        Riga(M, M.rptcListaQuinquies, 100, "028100", "15", "123", "1", "FR", "12345678901", 100, "7", "10/02/15", "620111", "I", "B", "FR")
+        Riga(M, M.rptcListaQuinquies, 50, "028100", "15", "124", "1", "DE", "123456789", 50, "8", "11/02/15", "620111", "I", "B", "DE")
+        Dim R = Apri(Salva(M), "C")
+
+        R.tabModello.SelectedIndex = 4
+        R.rptcListaQuinquies.Row = 0
+        Dialoghi.Rispondi(MsgBoxResult.Yes, Sub() Comando(R, "cmdElimina2"))
+        Dim Id = Salva(R)
+
+        Assert.That(Registra.Conta("SELECT COUNT(*) FROM M_INTRA_1_QUINQUIES WHERE ID=" & Id), [Is].EqualTo(1))
+    End Sub
+
+    <Test>
+    Public Sub AnnullaAllaDomandaDiSalvareRestaNelDialogo()
+        Dim D = Global.Intrastat2015.My.MyProject.Forms.frmINTRA1Bis
+        D.Rigo(False, False, False)
+        Dim Aperto As Boolean
+        Dialoghi.Apri(Sub(f)
+                          If f IsNot D Then f.DialogResult = DialogResult.Cancel : Exit Sub
+                          f.BeginInvoke(Sub()
+                                            D.cmdCancel.PerformClick()
+                                            Aperto = D.DialogResult = DialogResult.None
+                                            D.DialogResult = DialogResult.Abort
+                                        End Sub)
+                      End Sub, Sub() D.ShowDialog())
+        Assert.That(Aperto)
     End Sub
 
     <Test>

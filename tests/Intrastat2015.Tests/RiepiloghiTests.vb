@@ -58,6 +58,16 @@ Public Class RiepiloghiTests
     End Sub
 
     <Test>
+    Public Sub SenzaAziendeNessunRiepilogo()
+        TestDatabase.Apri()
+
+        Lista().cmdRiepilogoTrimetri.PerformClick()
+        Lista().cmdRiepilogoAnno.PerformClick()
+
+        Assert.That(Application.OpenForms.OfType(Of frmRiepilogoTrimestri)().Any() Or Application.OpenForms.OfType(Of frmRiepilogoAnno)().Any(), [Is].False)
+    End Sub
+
+    <Test>
     Public Sub AnnoCorrenteEPrecedente()
         ' The previous year's database, with a return of the same company code.
         SaveSetting("Intrastat2014", "Costanti", "Connessione", TestDatabase.Apri())
