@@ -19,10 +19,10 @@ Public Class StampaTests
         VecchioTemp = Environment.GetEnvironmentVariable("TEMP")
         Environment.SetEnvironmentVariable("PATH", Apritore & ":" & VecchioPath)
         Modelli = TestContext.CurrentContext.TestDirectory
-        Do Until IO.Directory.Exists(IO.Path.Combine(Modelli, "002_Intrastat2015/src/Modelli"))
+        Do Until IO.Directory.Exists(IO.Path.Combine(Modelli, "Intrastat2015/src/Modelli"))
             Modelli = IO.Path.GetDirectoryName(Modelli)
         Loop
-        Modelli = IO.Path.Combine(Modelli, "002_Intrastat2015/src/Modelli")
+        Modelli = IO.Path.Combine(Modelli, "Intrastat2015/src/Modelli")
     End Sub
 
     <OneTimeTearDown>

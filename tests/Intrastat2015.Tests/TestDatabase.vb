@@ -7,13 +7,13 @@ Public Module TestDatabase
         Dim Cartella = IO.Path.Combine(IO.Path.GetTempPath(), "Intrastat2015Test", Guid.NewGuid().ToString("N"))
         Dim File = IO.Path.Combine(Cartella, "Dati2015.mdb")
         Dim Radice = TestContext.CurrentContext.TestDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(Radice, "002_Intrastat2015/src/Database/Dati2015.sql"))
+        Do Until IO.File.Exists(IO.Path.Combine(Radice, "Intrastat2015/src/Database/Dati2015.sql"))
             Radice = IO.Path.GetDirectoryName(Radice)
         Loop
         IO.Directory.CreateDirectory(Cartella)
         Using Cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & File), Cmd = Cn.CreateCommand()
             Cn.Open()
-            Cmd.CommandText = IO.File.ReadAllText(IO.Path.Combine(Radice, "002_Intrastat2015/src/Database/Dati2015.sql"))
+            Cmd.CommandText = IO.File.ReadAllText(IO.Path.Combine(Radice, "Intrastat2015/src/Database/Dati2015.sql"))
             Cmd.ExecuteNonQuery()
         End Using
         basModulo.Base.Close()
