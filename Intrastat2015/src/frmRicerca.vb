@@ -71,7 +71,7 @@ Public Class frmRicerca
 
                 ' ADO arguments: keyset cursor (1), read-only lock (1), unspecified options (-1).
                 ' Every branch uses the same values.
-                DirectCast(rsIntermedio, ADODB._Recordset).Open("SELECT CODICE, DESCRIZIONE, FULLTEXT FROM NOMENCLATURA_COMBINATA ORDER BY ID", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT CODICE, DESCRIZIONE, FULLTEXT FROM NOMENCLATURA_COMBINATA ORDER BY ID", Base, 1, 1, -1)
 
                 cnLettura.Fill(rdDDTInternazionalein, rsIntermedio, "NOMENCLATURA_COMBINATA")
                 rptcListaCerca.SetDataBinding(rdDDTInternazionalein, "NOMENCLATURA_COMBINATA")
@@ -79,7 +79,7 @@ Public Class frmRicerca
                 ' Any error while closing is swallowed, so the grid stays bound and the window
                 ' still opens.
                 Try
-                    DirectCast(rsIntermedio, ADODB._Recordset).Close()
+                    rsIntermedio.Close()
                 Catch ex As Exception
 
                 End Try

@@ -1,14 +1,7 @@
-' Stand-in for ADODB.Recordset, _Recordset, Fields and Field (Microsoft ActiveX Data Objects).
+' Stand-in for ADODB.Recordset, Fields and Field (Microsoft ActiveX Data Objects).
 ' Open reads every row at once (a keyset fixed at Open, exact RecordCount) and closes the reader;
 ' rows of a "SELECT * FROM table" keep their SQLite rowid, so AddNew/Update write them back.
-Public Interface _Recordset
-    Sub Open(Source As String, ActiveConnection As Connection, Optional CursorType As CursorTypeEnum = CursorTypeEnum.adOpenForwardOnly,
-             Optional LockType As LockTypeEnum = LockTypeEnum.adLockReadOnly, Optional Options As Integer = -1)
-    Sub Close()
-End Interface
-
 Public Class Recordset
-    Implements _Recordset
     Friend Cn As Connection
     Friend Tabella As String
     Friend Nomi As New List(Of String)
@@ -22,7 +15,7 @@ Public Class Recordset
     Private Pos As Integer
 
     Public Sub Open(Source As String, ActiveConnection As Connection, Optional CursorType As CursorTypeEnum = CursorTypeEnum.adOpenForwardOnly,
-                    Optional LockType As LockTypeEnum = LockTypeEnum.adLockReadOnly, Optional Options As Integer = -1) Implements _Recordset.Open
+                    Optional LockType As LockTypeEnum = LockTypeEnum.adLockReadOnly, Optional Options As Integer = -1)
         Close()
         Cn = ActiveConnection
         If Cn.Cartella IsNot Nothing Then
@@ -89,7 +82,7 @@ Public Class Recordset
         For i = 1 To Nomi.Count : Tipi.Add("TEXT") : Next
     End Sub
 
-    Public Sub Close() Implements _Recordset.Close
+    Public Sub Close()
         Nomi.Clear() : Tipi.Clear() : Righe.Clear() : RowId.Clear() : Modificati.Clear()
         Tabella = Nothing : Nuovo = False : Pos = 0 : Aperto = False
     End Sub

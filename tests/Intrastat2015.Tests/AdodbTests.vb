@@ -76,9 +76,9 @@ Public Class AdodbTests
     <Test>
     Public Sub FillDaRecordsetDaLaTabellaDellaRicerca()
         Dim Ds As New DataSet, Da As New ADODB.OleDbDataAdapter
-        DirectCast(Rs, ADODB._Recordset).Open("SELECT CODICE, DESCRIZIONE, FULLTEXT FROM NOMENCLATURA_COMBINATA ORDER BY ID", basModulo.Base, 1, 1, -1)
+        Rs.Open("SELECT CODICE, DESCRIZIONE, FULLTEXT FROM NOMENCLATURA_COMBINATA ORDER BY ID", basModulo.Base, 1, 1, -1)
         Da.Fill(Ds, Rs, "NOMENCLATURA_COMBINATA")
-        DirectCast(Rs, ADODB._Recordset).Close()
+        Rs.Close()
         Dim T = Ds.Tables("NOMENCLATURA_COMBINATA")
         Assert.That(T.Rows(1)("fulltext"), [Is].EqualTo("09011100 CAFFE' NON TORREFATTO, NON DECAFFEINIZZATO"))
         T.Rows(1).Delete()
