@@ -15,9 +15,8 @@ Module basConversioni
         ' Default used when Release has no row, or when any of Major, Minor or Revision is null or
         ' not numeric.
         VersioneDatabase = "001" & "000" & "000"
-        ' Cursor type 1 is keyset and lock type 3 is optimistic, so the recordset can be updated
-        ' in place.
-        Rs.Open("SELECT * FROM Release", Base, 1, 3)
+        ' The optimistic lock lets the recordset be updated in place.
+        Rs.Open("SELECT * FROM Release", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If Not Rs.EOF Then
             If Not IsDBNull(Rs.Fields("Major").Value) Then
                 If IsNumeric(Rs.Fields("Major").Value) Then
@@ -41,7 +40,7 @@ Module basConversioni
 
         Conversioni = True
         If Conversioni = True Then
-            Rs.Open("SELECT * FROM Release", Base, 1, 3)
+            Rs.Open("SELECT * FROM Release", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             ' Release holds one row: it is added when the table is empty, otherwise the first row
             ' is overwritten.
             If Rs.EOF Then Rs.AddNew()
@@ -75,7 +74,7 @@ Converti:
         ' when nothing was imported.
         Valore = GetSetting("Intrastat2015", "Costanti", "Conversione2014", "No")
         If Valore = "No" Then
-            RsConverter.Open("SELECT * FROM Anagrafiche", Base, 1, 3)
+            RsConverter.Open("SELECT * FROM Anagrafiche", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             ' Records are imported only into an empty Anagrafiche, so existing data is never
             ' duplicated or mixed with the old records.
             If RsConverter.EOF Then
@@ -89,8 +88,8 @@ Converti:
                         CnIntr2014.CursorLocation = 2
                         CnIntr2014.Open("")
 
-                        ' Lock type 1 opens the previous year's tables read-only.
-                        RsConverted.Open("SELECT * FROM Anagrafiche", CnIntr2014, 1, 1)
+                        ' The previous year's tables are opened read-only.
+                        RsConverted.Open("SELECT * FROM Anagrafiche", CnIntr2014, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                         Do While Not RsConverted.EOF
 
                             RsConverter.AddNew()
@@ -120,12 +119,12 @@ Converti:
                         RsConverted.Close()
 
 
-                        RsConverted.Open("SELECT * FROM ANA_CLI_FOR", CnIntr2014, 1, 1)
+                        RsConverted.Open("SELECT * FROM ANA_CLI_FOR", CnIntr2014, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                         Do While Not RsConverted.EOF
                             ' A partner is copied only if no row with the same CODICESTATO and
                             ' CODICEIVA exists. A null value becomes an empty string, and single
                             ' quotes are doubled to keep the SQL literal intact.
-                            RsCliFor.Open("SELECT * FROM ANA_CLI_FOR WHERE CODICESTATO='" & Replace(RsConverted.Fields("CODICESTATO").Value & "", "'", "''") & "' AND CODICEIVA='" & Replace(RsConverted.Fields("CODICEIVA").Value & "", "'", "''") & "'", Base, 1, 3)
+                            RsCliFor.Open("SELECT * FROM ANA_CLI_FOR WHERE CODICESTATO='" & Replace(RsConverted.Fields("CODICESTATO").Value & "", "'", "''") & "' AND CODICEIVA='" & Replace(RsConverted.Fields("CODICEIVA").Value & "", "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                             If RsCliFor.EOF Then
                                 RsCliFor.AddNew()
                                 RsCliFor.Fields("CODICESTATO").Value = RsConverted.Fields("CODICESTATO").Value
@@ -174,11 +173,11 @@ Converti:
         VerificaEsistenzaTabella = True
         Try
             ' Any failure opening the table returns False, not only a missing table.
-            Rs.Open("SELECT TOP 1 * FROM " & NOME & "", Base, 1, 1)
+            Rs.Open("SELECT TOP 1 * FROM " & NOME & "", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         Catch ex As Exception
             VerificaEsistenzaTabella = False
         End Try
-        If Rs.State = 1 Then Rs.Close()
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
         Rs = Nothing
     End Function
 End Module

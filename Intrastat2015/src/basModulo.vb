@@ -49,7 +49,7 @@ Module basModulo
         End If
         ' Cursor 1 with lock 3 gives an updatable recordset, which AddNew and Update need.
         ' Apostrophes are doubled so the value stays inside the SQL literal.
-        Appoggio.Open("SELECT * FROM Anagrafiche WHERE CodiceAna= '" & Replace(CodAnaAzienda, "'", "''") & "'", Base, 1, 3)
+        Appoggio.Open("SELECT * FROM Anagrafiche WHERE CodiceAna= '" & Replace(CodAnaAzienda, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If Appoggio.EOF Then
             Appoggio.AddNew()
         End If
@@ -78,7 +78,7 @@ Module basModulo
         Appoggio.Close()
         ' Every record sharing this CodiceUA gets the same SezioneDoganale and ProgressivoSede.
         If CodiceUA <> "" Then
-            Appoggio.Open("SELECT * FROM Anagrafiche WHERE CodiceUA= '" & Replace(CodiceUA, "'", "''") & "'", Base, 1, 3)
+            Appoggio.Open("SELECT * FROM Anagrafiche WHERE CodiceUA= '" & Replace(CodiceUA, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Appoggio.EOF = False
                 Appoggio.Fields("CodiceUA").Value = CodiceUA
                 Appoggio.Fields("SezioneDoganale").Value = SezioneDoganale
@@ -104,7 +104,7 @@ Errore:
 
         ' A partner is keyed by state plus VAT code. A blank in either means nothing is saved.
         If Trim(sStato) = "" Or Trim(sCodiceIVA) = "" Then Exit Sub
-        Appoggio.Open("SELECT * FROM [ANA_CLI_FOR] WHERE CODICESTATO='" & Replace(sStato, "'", "''") & "' AND CODICEIVA='" & Replace(sCodiceIVA, "'", "''") & "'", Base, 1, 3)
+        Appoggio.Open("SELECT * FROM [ANA_CLI_FOR] WHERE CODICESTATO='" & Replace(sStato, "'", "''") & "' AND CODICEIVA='" & Replace(sCodiceIVA, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If Appoggio.EOF Then
             Appoggio.AddNew()
         End If
@@ -132,17 +132,17 @@ Errore:
 
         Primo = 1
 
-        Appoggio1.Open("SELECT COUNT(*) FROM Anagrafiche", Base, 0, 1)
+        Appoggio1.Open("SELECT COUNT(*) FROM Anagrafiche", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
         CreaCodiceAzienda = Appoggio1.Fields(0).Value
         Appoggio1.Close()
         Do
-            Appoggio1.Open("SELECT * FROM Anagrafiche WHERE CodiceAna='" & CreaCodiceAzienda & "'", Base, 0, 1)
+            Appoggio1.Open("SELECT * FROM Anagrafiche WHERE CodiceAna='" & CreaCodiceAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
             If Appoggio1.EOF Then
                 Appoggio1.Close()
                 Exit Do
             Else
                 Appoggio1.Close()
-                Appoggio1.Open("SELECT COUNT(*) FROM Anagrafiche", Base, 0, 1)
+                Appoggio1.Open("SELECT COUNT(*) FROM Anagrafiche", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
                 CreaCodiceAzienda = Appoggio1.Fields(0).Value + Primo
                 Primo = Primo + 1
                 Appoggio1.Close()
@@ -256,7 +256,7 @@ Errore:
             ' An automatic check runs at most once a calendar day, using the date kept in the
             ' COSTANTI row AGGIORNAMENTO. The first run creates the row and goes ahead.
             If Automatico = True Then
-                Appoggio.Open("SELECT * FROM COSTANTI WHERE CODICE='AGGIORNAMENTO'", Base, 1, 3)
+                Appoggio.Open("SELECT * FROM COSTANTI WHERE CODICE='AGGIORNAMENTO'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                 If Appoggio.EOF Then
                     Appoggio.AddNew()
                     Appoggio.Fields("Codice").Value = "AGGIORNAMENTO"
@@ -284,7 +284,7 @@ Errore:
                 If System.IO.File.Exists(CostPath & "ZallaFenLiveUpdate.exe") = True Then ApriLink(CostPath & "ZallaFenLiveUpdate.exe")
                 ' The date is stamped only if the row exists, so a manual check with no row leaves
                 ' none behind.
-                Appoggio.Open("SELECT * FROM COSTANTI WHERE CODICE='AGGIORNAMENTO'", Base, 1, 3)
+                Appoggio.Open("SELECT * FROM COSTANTI WHERE CODICE='AGGIORNAMENTO'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                 If Not Appoggio.EOF Then
                     Appoggio.Fields("Codice").Value = "AGGIORNAMENTO"
                     Appoggio.Fields("descrizione").Value = CStr(CDate(FormatDateTime(Now, DateFormat.ShortDate)))

@@ -495,10 +495,9 @@ errGestione:
         If Trim(txtDato5.Text) <> "" And Trim(txtDato6.Text) <> "" Then
 
 
-            ' Mode 0 and 1 are a forward-only, read-only cursor.
             rsCLiFor.Open("SELECT DENOMINAZIONE FROM [ANA_CLI_FOR] WHERE CODICESTATO='" & _
              basModulo.FmtSQLPar(txtDato5.Text) & "' AND CODICEIVA='" & _
-             basModulo.FmtSQLPar(txtDato6.Text) & "'", basModulo.Base, 0, 1)
+             basModulo.FmtSQLPar(txtDato6.Text) & "'", basModulo.Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
 
             If Not rsCLiFor.EOF Then
 

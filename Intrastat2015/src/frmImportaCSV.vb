@@ -59,7 +59,7 @@ Public Class frmImportaCSV
         CreateSchemaFile(Cartella, System.IO.Path.GetFileName(NomeFile), 15)
         Cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Cartella & ";Extended Properties=""text;HDR=No;FMT=Delimited"""
         Cn.Open()
-        Rs.Open("SELECT * FROM [" & System.IO.Path.GetFileName(NomeFile) & "]", Cn, 0, 1)
+        Rs.Open("SELECT * FROM [" & System.IO.Path.GetFileName(NomeFile) & "]", Cn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
         ImportaFile = 0
         InsRigoDaImportazione = True
         Try

@@ -35,7 +35,7 @@ Partial Public Class frmModello
         Dim RecAna As New ADODB.Recordset
         If CodAnaAzienda <> "" Then
             ' Doubling single quotes keeps the code inside the SQL string literal.
-            RecAna.Open("SELECT RagioneSociale, Nome, PartitaIVASigla, PartitaIVA, Persona, DelegatoRagioneSociale, DelegatoPartitaIVASigla, DelegatoPartitaIVA, CodiceUA FROM Anagrafiche WHERE CodiceAna='" & Replace(CodAnaAzienda, "'", "''") & "'", Base, 0, 1)
+            RecAna.Open("SELECT RagioneSociale, Nome, PartitaIVASigla, PartitaIVA, Persona, DelegatoRagioneSociale, DelegatoPartitaIVASigla, DelegatoPartitaIVA, CodiceUA FROM Anagrafiche WHERE CodiceAna='" & Replace(CodAnaAzienda, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
             If Not RecAna.EOF Then
                 If IsDBNull(RecAna("PartitaIVA").Value) = False Then lblPartitaIVA.Text = RecAna("PartitaIVA").Value
                 If IsDBNull(RecAna("Persona").Value) = False Then
@@ -60,7 +60,7 @@ Partial Public Class frmModello
         ' edit and keeps its stored period.
         If lblID.Text = "" Then
             'il periodo
-            RecAna.Open("SELECT * FROM [M_INTRA_FRONTESPIZIO] WHERE CodiceAna='" & Replace(CodAnaAzienda, "'", "''") & "' AND TIPO='" & Replace(TipoModello, "'", "''") & "' ORDER BY TIPO, ANNO DESC, PERIODO DESC, PERIODICITA", Base, 1, 1)
+            RecAna.Open("SELECT * FROM [M_INTRA_FRONTESPIZIO] WHERE CodiceAna='" & Replace(CodAnaAzienda, "'", "''") & "' AND TIPO='" & Replace(TipoModello, "'", "''") & "' ORDER BY TIPO, ANNO DESC, PERIODO DESC, PERIODICITA", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not RecAna.EOF Then
                 If IsDBNull(RecAna("PERIODICITA").Value) = False Then
                     If RecAna("PERIODICITA").Value = "M" Then

@@ -16,7 +16,7 @@ Partial Public Class frmModello
 
         lblID.Text = ""
         If Id <> 0 Then
-            rs.Open("SELECT * FROM M_INTRA_FRONTESPIZIO WHERE ID=" & Id, Base, 1, 1)
+            rs.Open("SELECT * FROM M_INTRA_FRONTESPIZIO WHERE ID=" & Id, Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rs.EOF Then
                 lblID.Text = Id
                 ' Salva writes a month as "01".."12" and a quarter as "01".."04"; the quarter box
@@ -64,7 +64,7 @@ Errore:
         Dim Importo As Double
 
         ds.Tables.Clear()
-        rs.Open("SELECT * FROM " & Tabella & " WHERE ID=" & Id & " ORDER BY C01PROGRESSIVO", Base, 1, 1)
+        rs.Open("SELECT * FROM " & Tabella & " WHERE ID=" & Id & " ORDER BY C01PROGRESSIVO", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         da.Fill(ds, rs, Tabella)
         rs.Close()
         Griglia.SetDataBinding(ds, Tabella)

@@ -69,9 +69,8 @@ Public Class frmRicerca
 
                 Cursor.Current = Cursors.WaitCursor
 
-                ' ADO arguments: keyset cursor (1), read-only lock (1), unspecified options (-1).
-                ' Every branch uses the same values.
-                rsIntermedio.Open("SELECT CODICE, DESCRIZIONE, FULLTEXT FROM NOMENCLATURA_COMBINATA ORDER BY ID", Base, 1, 1, -1)
+                ' -1 leaves the options unspecified. Every branch opens its recordset the same way.
+                rsIntermedio.Open("SELECT CODICE, DESCRIZIONE, FULLTEXT FROM NOMENCLATURA_COMBINATA ORDER BY ID", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
 
                 cnLettura.Fill(rdDDTInternazionalein, rsIntermedio, "NOMENCLATURA_COMBINATA")
                 rptcListaCerca.SetDataBinding(rdDDTInternazionalein, "NOMENCLATURA_COMBINATA")
@@ -108,7 +107,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
                 ' Clears rows left from an earlier call before new rows are appended.
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [PAESI_INTERNAZIONALI] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [PAESI_INTERNAZIONALI] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     ' DBNull becomes "" so both AddItem and the string join get plain strings.
                     If Not IsDBNull(rsIntermedio.Fields("CODICE").Value) Then
@@ -148,7 +147,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [STATO] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [STATO] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICE").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICE").Value
@@ -186,7 +185,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [PROVINCE] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [PROVINCE] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICE").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICE").Value
@@ -223,7 +222,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [SEZIONI_DOGANALI] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [SEZIONI_DOGANALI] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICE").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICE").Value
@@ -260,7 +259,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [MODO_TRASP] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [MODO_TRASP] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICE").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICE").Value
@@ -303,7 +302,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [COND_CONS] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [COND_CONS] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICEA").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICEA").Value
@@ -348,7 +347,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [NATURA_TRANS] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [NATURA_TRANS] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICE").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICE").Value
@@ -386,7 +385,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [CODICE_SERVIZIO] ORDER BY CODICE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [CODICE_SERVIZIO] ORDER BY CODICE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICE").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICE").Value
@@ -427,7 +426,7 @@ Public Class frmRicerca
                 rptcListaCerca.RootTable.Columns("fulltext").Visible = False
 
                 rptcListaCerca.ClearItems()
-                rsIntermedio.Open("SELECT * FROM [ANA_CLI_FOR] ORDER BY DENOMINAZIONE", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [ANA_CLI_FOR] ORDER BY DENOMINAZIONE", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("CODICESTATO").Value) Then
                         vettore(0) = rsIntermedio.Fields("CODICESTATO").Value
@@ -476,7 +475,7 @@ Public Class frmRicerca
                 ' GROUP BY on both fields removes duplicate delegates. A VAT number stored with
                 ' two different names still appears twice. Rows whose DelegatoPartitaIVA is NULL
                 ' are also excluded, because NULL <> '' is not true in SQL.
-                rsIntermedio.Open("SELECT DelegatoPartitaIVA, DelegatoRagioneSociale FROM [Anagrafiche] WHERE DelegatoPartitaIVA<>'' GROUP BY DelegatoPartitaIVA, DelegatoRagioneSociale", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT DelegatoPartitaIVA, DelegatoRagioneSociale FROM [Anagrafiche] WHERE DelegatoPartitaIVA<>'' GROUP BY DelegatoPartitaIVA, DelegatoRagioneSociale", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
                     If Not IsDBNull(rsIntermedio.Fields("DelegatoPartitaIVA").Value) Then
                         vettore(0) = rsIntermedio.Fields("DelegatoPartitaIVA").Value
@@ -527,7 +526,7 @@ Public Class frmRicerca
                 ' Apostrophes are doubled so a value such as "A'B" becomes 'A''B' and stays inside
                 ' the SQL literal. Called with no cParametro, this matches TIPO=''. TIPO is fixed
                 ' by the WHERE clause, so rows end up newest first by ANNO, then PERIODO.
-                rsIntermedio.Open("SELECT * FROM [M_INTRA_FRONTESPIZIO] WHERE CodiceAna='" & Replace(CodAnaAzienda, "'", "''") & "' AND TIPO='" & Replace(cParametro, "'", "''") & "' ORDER BY TIPO, ANNO DESC, PERIODO DESC, PERIODICITA", Base, 1, 1, -1)
+                rsIntermedio.Open("SELECT * FROM [M_INTRA_FRONTESPIZIO] WHERE CodiceAna='" & Replace(CodAnaAzienda, "'", "''") & "' AND TIPO='" & Replace(cParametro, "'", "''") & "' ORDER BY TIPO, ANNO DESC, PERIODO DESC, PERIODICITA", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
                 While Not rsIntermedio.EOF
 
                     If Not IsDBNull(rsIntermedio.Fields("ID").Value) Then
