@@ -17,8 +17,7 @@ Public Class frmInputAzienda
         ' routine, so the cursor and Me.Enabled are still restored.
         On Error GoTo L0
 
-        Dim ConnMy As New ADODB.Recordset
-        Dim RsTmp As New ADODB.Recordset
+        Dim RsAziende As New ADODB.Recordset
         Dim ArrStr(2) As String
         Dim StringaRic As String
         Dim Counter As Int32
@@ -30,11 +29,11 @@ Public Class frmInputAzienda
 
         rptcLista.ClearItems()
 
-        ConnMy.Open("SELECT CodiceANA, RagioneSociale, Nome, PartitaIVA FROM Anagrafiche Order by RagioneSociale", Base, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+        RsAziende.Open("SELECT CodiceANA, RagioneSociale, Nome, PartitaIVA FROM Anagrafiche Order by RagioneSociale", Base, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
         ' Buttons that act on an existing company are enabled only when Anagrafiche has at least
         ' one row.
-        If Not ConnMy.EOF Then
+        If Not RsAziende.EOF Then
             cmdGestioneIntrastat.Enabled = True
             cmdEliminaAzienda.Enabled = True
             cmdTelematico.Enabled = True
@@ -45,7 +44,7 @@ Public Class frmInputAzienda
         End If
 
 
-        Do While Not ConnMy.EOF
+        Do While Not RsAziende.EOF
 
             ' Clear the cells for every row, so a NULL field does not keep the previous company's
             ' value.
@@ -53,11 +52,11 @@ Public Class frmInputAzienda
                 ArrStr(Counter) = ""
             Next
 
-            If Not IsDBNull(ConnMy.Fields("PartitaIVA").Value) Then ArrStr(0) = ConnMy.Fields("PartitaIVA").Value
-            If Not IsDBNull(ConnMy.Fields("RagioneSociale").Value) Then ArrStr(1) = ConnMy.Fields("RagioneSociale").Value
+            If Not IsDBNull(RsAziende.Fields("PartitaIVA").Value) Then ArrStr(0) = RsAziende.Fields("PartitaIVA").Value
+            If Not IsDBNull(RsAziende.Fields("RagioneSociale").Value) Then ArrStr(1) = RsAziende.Fields("RagioneSociale").Value
             ' Nome is appended after RagioneSociale with one space, e.g. "X" and "Y" give "X Y".
-            If Not IsDBNull(ConnMy.Fields("Nome").Value) Then ArrStr(1) = ArrStr(1) & " " & ConnMy.Fields("Nome").Value
-            If Not IsDBNull(ConnMy.Fields("CodiceANA").Value) Then ArrStr(2) = ConnMy.Fields("CodiceANA").Value
+            If Not IsDBNull(RsAziende.Fields("Nome").Value) Then ArrStr(1) = ArrStr(1) & " " & RsAziende.Fields("Nome").Value
+            If Not IsDBNull(RsAziende.Fields("CodiceANA").Value) Then ArrStr(2) = RsAziende.Fields("CodiceANA").Value
 
             ' The fourth column joins all three values, each followed by a space, e.g. "P X Y C ".
             StringaRic = ""
@@ -69,11 +68,11 @@ Public Class frmInputAzienda
             ' this column order.
             rptcLista.AddItem(ArrStr(0), ArrStr(1), ArrStr(2), StringaRic)
 
-            ConnMy.MoveNext()
+            RsAziende.MoveNext()
 
         Loop
 
-        ConnMy.Close()
+        RsAziende.Close()
 
         ' Select the first row so the buttons that read SelectedItems(0) start with a row.
         If rptcLista.RowCount > 0 Then rptcLista.Row = 0

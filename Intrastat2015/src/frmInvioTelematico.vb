@@ -990,16 +990,16 @@ L0:
 
             Dim Conn As ADODB.Connection
             Dim strStringaConnessione As String = ""
-            Dim DatabaseAccessPassword As String = ""
+            Dim PercorsoArchivio As String = ""
             Conn = New ADODB.Connection
             Dim rRsInterna As New ADODB.Recordset
 
             'Se non trovato nel primo file .mdb, lo cerca nell'archivio storico
-            DatabaseAccessPassword = GetSetting("Intrastat2014", "Costanti", "Connessione", "")
-            If Trim(DatabaseAccessPassword) <> "" Then
-                If File.Exists(DatabaseAccessPassword) Then
+            PercorsoArchivio = GetSetting("Intrastat2014", "Costanti", "Connessione", "")
+            If Trim(PercorsoArchivio) <> "" Then
+                If File.Exists(PercorsoArchivio) Then
                     strStringaConnessione = "Provider=Microsoft.Jet.OLEDB.4.0" & _
-                                                      ";Data Source=" & DatabaseAccessPassword & _
+                                                      ";Data Source=" & PercorsoArchivio & _
                                                       ";Mode=ReadWrite|Share Deny None" & _
                                                       ";Persist Security Info=False" & _
                                                       ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
@@ -1119,7 +1119,7 @@ L0:
     ''' the grid. When there is just one code, it selects it.
     ''' </summary>
     Private Sub RiempiComboAbilitati()
-        Dim rsFittizzio As ADODB.Recordset
+        Dim rsAnagrafiche As ADODB.Recordset
 
         cmbCodiceUA.Items.Clear()
         ' The blank first item means no code. Callers test for an empty SelectedValue.
@@ -1128,37 +1128,37 @@ L0:
         If chkEntratel.Checked Then
             If chkConDelegato.Checked Then
                 'Riempi con delegato (Delegato-Azienda)
-                rsFittizzio = New ADODB.Recordset
+                rsAnagrafiche = New ADODB.Recordset
                 ' GROUP BY lists each delegate once.
-                rsFittizzio.Open("SELECT DelegatoPartitaIVA FROM Anagrafiche WHERE CodiceUA='ZENT' AND DelegatoPartitaIVA<>'' GROUP BY DelegatoPartitaIVA ORDER BY DelegatoPartitaIVA", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
-                Do While Not rsFittizzio.EOF
-                    cmbCodiceUA.Items.Add(rsFittizzio.Fields("DelegatoPartitaIVA").Value & " - " & Denominazione(rsFittizzio.Fields("DelegatoPartitaIVA").Value), rsFittizzio.Fields("DelegatoPartitaIVA").Value)
-                    rsFittizzio.MoveNext()
+                rsAnagrafiche.Open("SELECT DelegatoPartitaIVA FROM Anagrafiche WHERE CodiceUA='ZENT' AND DelegatoPartitaIVA<>'' GROUP BY DelegatoPartitaIVA ORDER BY DelegatoPartitaIVA", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
+                Do While Not rsAnagrafiche.EOF
+                    cmbCodiceUA.Items.Add(rsAnagrafiche.Fields("DelegatoPartitaIVA").Value & " - " & Denominazione(rsAnagrafiche.Fields("DelegatoPartitaIVA").Value), rsAnagrafiche.Fields("DelegatoPartitaIVA").Value)
+                    rsAnagrafiche.MoveNext()
                 Loop
-                rsFittizzio.Close()
+                rsAnagrafiche.Close()
             Else
                 'Riempi senza delegato: solo uno (Azienda)
-                rsFittizzio = New ADODB.Recordset
+                rsAnagrafiche = New ADODB.Recordset
                 ' Companies without a delegate: DelegatoPartitaIVA is empty or NULL.
-                rsFittizzio.Open("SELECT PartitaIVA FROM Anagrafiche WHERE (CodiceUA='ZENT' AND DelegatoPartitaIVA='') OR (CodiceUA='ZENT' AND DelegatoPartitaIVA IS NULL) GROUP BY PartitaIVA ORDER BY PartitaIVA", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
-                Do While Not rsFittizzio.EOF
-                    cmbCodiceUA.Items.Add(rsFittizzio.Fields("PartitaIVA").Value & " - " & Denominazione(rsFittizzio.Fields("PartitaIVA").Value), rsFittizzio.Fields("PartitaIVA").Value)
-                    rsFittizzio.MoveNext()
+                rsAnagrafiche.Open("SELECT PartitaIVA FROM Anagrafiche WHERE (CodiceUA='ZENT' AND DelegatoPartitaIVA='') OR (CodiceUA='ZENT' AND DelegatoPartitaIVA IS NULL) GROUP BY PartitaIVA ORDER BY PartitaIVA", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
+                Do While Not rsAnagrafiche.EOF
+                    cmbCodiceUA.Items.Add(rsAnagrafiche.Fields("PartitaIVA").Value & " - " & Denominazione(rsAnagrafiche.Fields("PartitaIVA").Value), rsAnagrafiche.Fields("PartitaIVA").Value)
+                    rsAnagrafiche.MoveNext()
                 Loop
-                rsFittizzio.Close()
+                rsAnagrafiche.Close()
             End If
         Else
             ' Carica i codici utente abilitato, escluso ZENT
-            rsFittizzio = New ADODB.Recordset
-            rsFittizzio.Open("SELECT CodiceUA FROM Anagrafiche WHERE CodiceUA<>'' GROUP BY CodiceUA ORDER BY CodiceUA", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
-            Do While Not rsFittizzio.EOF
+            rsAnagrafiche = New ADODB.Recordset
+            rsAnagrafiche.Open("SELECT CodiceUA FROM Anagrafiche WHERE CodiceUA<>'' GROUP BY CodiceUA ORDER BY CodiceUA", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
+            Do While Not rsAnagrafiche.EOF
                 ' ZENT is left out here. It is used only in Entratel mode.
-                If Not rsFittizzio.Fields("CodiceUA").Value = "ZENT" Then
-                    cmbCodiceUA.Items.Add(rsFittizzio.Fields("CodiceUA").Value & " - " & Denominazione(rsFittizzio.Fields("CodiceUA").Value), rsFittizzio.Fields("CodiceUA").Value)
+                If Not rsAnagrafiche.Fields("CodiceUA").Value = "ZENT" Then
+                    cmbCodiceUA.Items.Add(rsAnagrafiche.Fields("CodiceUA").Value & " - " & Denominazione(rsAnagrafiche.Fields("CodiceUA").Value), rsAnagrafiche.Fields("CodiceUA").Value)
                 End If
-                rsFittizzio.MoveNext()
+                rsAnagrafiche.MoveNext()
             Loop
-            rsFittizzio.Close()
+            rsAnagrafiche.Close()
         End If
 
         ' Defaults to the previous month, so January gives 12.
@@ -1250,22 +1250,22 @@ L0:
 
         Else
 
-            Dim rsFittizzio As New ADODB.Recordset
-            rsFittizzio.Open("SELECT * FROM Anagrafiche WHERE CodiceUA='" & Replace(CodiceUAPIVA, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
-            If Not rsFittizzio.EOF Then
-                If Not IsDBNull(rsFittizzio.Fields("DelegatoRagioneSociale").Value) Then
-                    StrRit = rsFittizzio.Fields("DelegatoRagioneSociale").Value
+            Dim rsAnagrafiche As New ADODB.Recordset
+            rsAnagrafiche.Open("SELECT * FROM Anagrafiche WHERE CodiceUA='" & Replace(CodiceUAPIVA, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+            If Not rsAnagrafiche.EOF Then
+                If Not IsDBNull(rsAnagrafiche.Fields("DelegatoRagioneSociale").Value) Then
+                    StrRit = rsAnagrafiche.Fields("DelegatoRagioneSociale").Value
                 End If
                 If Trim(StrRit) = "" Then
-                    If Not IsDBNull(rsFittizzio.Fields("RagioneSociale").Value) Then
-                        StrRit = rsFittizzio.Fields("RagioneSociale").Value
+                    If Not IsDBNull(rsAnagrafiche.Fields("RagioneSociale").Value) Then
+                        StrRit = rsAnagrafiche.Fields("RagioneSociale").Value
                     End If
-                    If Not IsDBNull(rsFittizzio.Fields("Nome").Value) Then
-                        StrRit = StrRit & " " & rsFittizzio.Fields("Nome").Value
+                    If Not IsDBNull(rsAnagrafiche.Fields("Nome").Value) Then
+                        StrRit = StrRit & " " & rsAnagrafiche.Fields("Nome").Value
                     End If
                 End If
             End If
-            rsFittizzio.Close()
+            rsAnagrafiche.Close()
 
         End If
 

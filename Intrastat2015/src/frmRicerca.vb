@@ -40,8 +40,8 @@ Public Class frmRicerca
 
             Case "NOMENCLATURA_COMBINATA"
 
-                Dim cnLettura As New ADODB.OleDbDataAdapter
-                Dim rdDDTInternazionalein As New DataSet
+                Dim daNomenclatura As New ADODB.OleDbDataAdapter
+                Dim dsNomenclatura As New DataSet
 
                 Me.Text = "Tabella Nomenclature combinate"
 
@@ -72,8 +72,8 @@ Public Class frmRicerca
                 ' -1 leaves the options unspecified. Every branch opens its recordset the same way.
                 rsIntermedio.Open("SELECT CODICE, DESCRIZIONE, FULLTEXT FROM NOMENCLATURA_COMBINATA ORDER BY ID", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly, -1)
 
-                cnLettura.Fill(rdDDTInternazionalein, rsIntermedio, "NOMENCLATURA_COMBINATA")
-                rptcListaCerca.SetDataBinding(rdDDTInternazionalein, "NOMENCLATURA_COMBINATA")
+                daNomenclatura.Fill(dsNomenclatura, rsIntermedio, "NOMENCLATURA_COMBINATA")
+                rptcListaCerca.SetDataBinding(dsNomenclatura, "NOMENCLATURA_COMBINATA")
 
                 ' Any error while closing is swallowed, so the grid stays bound and the window
                 ' still opens.
