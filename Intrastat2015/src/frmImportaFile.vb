@@ -78,6 +78,8 @@ Public Class frmImportaFile
         Dim CodiceAnagrafica As Boolean
         Dim ProgFile As Long = 1
         Dim Mese As String = ""
+        ' One recordset serves every table. Each Open is paired with a Close before the next Open,
+        ' because ADO refuses to open a recordset that is already open.
         Dim rs1 As New ADODB.Recordset
         Dim RSANA As New ADODB.Recordset
 
@@ -104,9 +106,6 @@ Public Class frmImportaFile
 
                         With documentToOpen
 
-                            ' One recordset serves every table. Each Open is paired with a Close
-                            ' before the next Open, because ADO refuses to open a recordset that
-                            ' is already open.
                             CapitoloIntrastat = ""
 
                             Do
