@@ -5,8 +5,7 @@ Partial Public Class clsCreaModelli
     ''' Prints one declaration. It reads the cover record and, depending on TIPO, the four detail
     ''' tables of INTRA1 or of INTRA2. It emits a cover page, then annex pages of up to ten rows
     ''' each. Path is the template folder, checked before any query runs. Idc is the declaration ID
-    ''' and ConnnessioneVista goes to ApriDataBase. On both normal exits the connection in Base is
-    ''' closed.
+    ''' and ConnnessioneVista goes to ApriDataBase. On every exit the connection in Base is closed.
     ''' </summary>
     Public Function IniziaStampa(ByVal Path As String, ByVal Idc As String, ByVal ConnnessioneVista As String) As Boolean
 
@@ -62,8 +61,6 @@ Partial Public Class clsCreaModelli
         ' Without the templates no query runs: the connection just opened is closed and False is
         ' returned.
         If EsistonoModelli = False Then
-            Base.Close()
-            Base = Nothing
             Return EsistonoModelli
         End If
 
@@ -1159,18 +1156,14 @@ Partial Public Class clsCreaModelli
             Case Else
                 MsgBox("Nessun dato trovato", MsgBoxStyle.Information, "Controllo:")
         End Select
-        Base.Close()
-        Base = Nothing
         ' Returns True whenever the templates exist, even when no data was found and nothing was
         ' printed.
         Return EsistonoModelli
         Finally
             If Rec IsNot Nothing AndAlso Rec.State <> ADODB.ObjectStateEnum.adStateClosed Then Rec.Close()
             Rec = Nothing
-            If Base IsNot Nothing Then
-                Base.Close()
-                Base = Nothing
-            End If
+            Base.Close()
+            Base = Nothing
         End Try
     End Function
 
