@@ -198,10 +198,8 @@ ERRORE:
                 MsgBox("Il campo 'Sezione doganale' inesistente in archivio.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Controllo")
                 txtSezioneDoganale.Focus()
                 ControllaDati = False
-                rsc.Close()
-            Else
-                rsc.Close()
             End If
+            rsc.Close()
         Else
             If Not (txtCodiceUA.Text = "0000") Then
                 If Not (txtProgressivoSede.Text = "000") Then
@@ -211,10 +209,8 @@ ERRORE:
                             MsgBox("Il campo 'Sezione doganale' inesistente in archivio.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Controllo")
                             txtSezioneDoganale.Focus()
                             ControllaDati = False
-                            rsc.Close()
-                        Else
-                            rsc.Close()
                         End If
+                        rsc.Close()
                     End If
 
                 End If
