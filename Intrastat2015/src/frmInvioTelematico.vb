@@ -202,8 +202,8 @@ L0:
     ''' reference number on each model.
     ''' </summary>
     Private Sub cmdTelematico_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTelematico.Click
-        ' On error, GestioneERRORE reports it and execution resumes at the next statement. The
-        ' loop therefore goes on, and the form is re-enabled at the end.
+        ' On error, GestioneERRORE reports it and the file is not made: once it is open, it is
+        ' removed and the models' marks are rolled back. The form is re-enabled.
         On Error GoTo L0
 
         Dim strCodiceUA As String
@@ -349,6 +349,7 @@ L0:
                 ' in bytes. Characters outside ASCII, such as accented letters, are written as
                 ' "?". Append is False, so an existing file is replaced.
                 myStream = My.Computer.FileSystem.OpenTextFileWriter(NomeFile, False, Encoding.ASCII)
+                Base.BeginTrans()
 
                 If TipoFileTelematico Then
                     myStream.WriteLine(strIR)
@@ -740,6 +741,7 @@ L0:
 
                 FileClose(1)
                 myStream.Close()
+                Base.CommitTrans()
 
                 Cursor = Cursors.Default
                 Me.Enabled = True
@@ -755,7 +757,13 @@ L0:
         Exit Sub
 L0:
         GestioneERRORE(Me.Text)
-        Resume Next
+        If myStream IsNot Nothing Then
+            myStream.Close()
+            File.Delete(NomeFile)
+            Base.RollbackTrans()
+        End If
+        Cursor = Cursors.Default
+        Me.Enabled = True
     End Sub
 
     ''' <summary>

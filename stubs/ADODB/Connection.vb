@@ -34,6 +34,20 @@ Public Class Connection
         End Using
     End Sub
 
+    ' A transaction on the SQLite connection, one level deep.
+    Public Function BeginTrans() As Integer
+        Execute("BEGIN")
+        Return 1
+    End Function
+
+    Public Sub CommitTrans()
+        Execute("COMMIT")
+    End Sub
+
+    Public Sub RollbackTrans()
+        Execute("ROLLBACK")
+    End Sub
+
     ' Rewrites the Jet forms the program sends that SQLite does not know.
     Friend Shared Function Jet(Sql As String) As String
         Sql = Regex.Replace(Sql, "^\s*DELETE\s+\*\s+FROM\b", "DELETE FROM", RegexOptions.IgnoreCase)

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' frmInvioTelematico: the returns of a user code and period, the telematic file written from them
 ''' (the code behind frmSceltaTipoFile's demo check: its dialog is closed with OK, as a licensed copy
-''' closes it), the returns marked as sent, and the list printed.
+''' closes it), the returns marked as sent (none when writing fails), and the list printed.
 ''' </summary>
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class InvioTelematicoTests
@@ -65,6 +65,23 @@ Public Class InvioTelematicoTests
         Assert.That(F.rptcListaModelli.RowCount, [Is].EqualTo(0))
         Assert.That(F.txtNRiferimento.Text, [Is].EqualTo("3"))
         Assert.That(F.udProgressivo.Text, [Is].EqualTo("02"))
+    End Sub
+
+    <Test>
+    Public Sub ErroreNelFileNessunModelloSegnatoInviato()
+        ' The INTRA-1 return, listed after the INTRA-2 one, has a services row with no invoice number.
+        basModulo.Base.Execute("UPDATE M_INTRA_1_QUATER SET C05NUMEROFT=NULL")
+        Dim F = Invio()
+        F.dtpData.Value = New Date(2015, 4, 10)
+
+        ' Every box and dialog is answered OK, so the error's "Continuare?" does not end the program.
+        Dim Testi = Dialoghi.Apri(Sub(d) d.DialogResult = DialogResult.OK, Sub() F.cmdTelematico.PerformClick())
+
+        Assert.That(Testi, Does.Contain("Continuare?").And.Not.Contain("Creazione file terminata."))
+        Assert.That(IO.File.Exists(IO.Path.Combine(Cartella, "AB120410.I01")), [Is].False)
+        Assert.That(Registra.Conta("SELECT COUNT(*) FROM M_INTRA_FRONTESPIZIO WHERE DataFile IS NOT NULL OR NFile IS NOT NULL"), [Is].EqualTo(0))
+        Assert.That(F.rptcListaModelli.RowCount, [Is].EqualTo(2))
+        Assert.That(F.Enabled, [Is].True)
     End Sub
 
     <Test>
